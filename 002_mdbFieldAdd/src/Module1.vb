@@ -9,12 +9,12 @@ Module Module1
     ''' bytes.
     ''' </summary>
     Declare Auto Function GetPrivateProfileString Lib "kernel32" _
-    (ByVal lpApplicationName As String, _
-     ByVal lpKeyName As String, _
-     ByVal lpDefault As String, _
+    (<MarshalAs(UnmanagedType.LPTStr)> ByVal lpApplicationName As String, _
+     <MarshalAs(UnmanagedType.LPTStr)> ByVal lpKeyName As String, _
+     <MarshalAs(UnmanagedType.LPTStr)> ByVal lpDefault As String, _
      ByVal lpReturnedString As StringBuilder, _
      ByVal nSize As UInteger, _
-     ByVal lpFileName As String) _
+     <MarshalAs(UnmanagedType.LPTStr)> ByVal lpFileName As String) _
      As UInteger
 
 

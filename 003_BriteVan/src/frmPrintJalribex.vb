@@ -75,7 +75,7 @@ Public Class frmPrintJalribex
             cultureInfoHoyou1.DateTimeFormat.Calendar = New System.Globalization.JapaneseCalendar()
             ' Rebuilding today's date from its parts drops the time of day. Only the year is
             ' formatted from it.
-            Dim nowDate1 As Date = New Date(Year(Now()), Month(Now()), Day(Now()))
+            Dim nowDate1 As Date = New Date(Year(Now()), Month(Now()), DateAndTime.Day(Now()))
 
             ' With the Japanese calendar set, "yy" gives the year within the current era as two
             ' digits, without the era name: era year 6 gives "06". With the culture's default
@@ -293,7 +293,7 @@ Public Class frmPrintJalribex
             Dim nen1 As String
             Dim cultureInfoHoyou1 As System.Globalization.CultureInfo = New System.Globalization.CultureInfo("ja-JP", True)
             cultureInfoHoyou1.DateTimeFormat.Calendar = New System.Globalization.JapaneseCalendar()
-            Dim nowDate1 As Date = New Date(Year(Now()), Month(Now()), Day(Now()))
+            Dim nowDate1 As Date = New Date(Year(Now()), Month(Now()), DateAndTime.Day(Now()))
 
             nen1 = nowDate1.ToString("yy", cultureInfoHoyou1)
             crParam9Values.Value = nen1 '年(和暦)

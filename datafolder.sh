@@ -1,0 +1,40 @@
+#!/bin/sh
+# Lays out the folder the three programs run in (default ./run). Under Mono a '\' is part of a file
+# name, so each file the code names, such as C:\BriteVan\BriteVan.mdb, is one file of that literal
+# name here; the other spellings the code uses link to it. Databases are built from their shipped
+# schemas where missing. Run ./build.sh first: the data folder links to the built programs.
+set -e
+top=$(cd "$(dirname "$0")" && pwd)
+data=${1:-$top/run}
+bin=Debug/net48
+mkdir -p "$data"
+cd "$data"
+
+# database files from their schemas (sqlite3), settings files from their shipped copies
+build_db() { [ -e "$1" ] || sqlite3 "$1" < "$2"; }
+build_db 'C:\BriteVan\EchoBackUpData\BriteVan.mdb' "$top/003_BriteVan/data/BriteVan.sql"
+build_db 'C:\BriteVan\EchoBackUpData\csv.mdb' "$top/003_BriteVan/data/csv.sql"
+build_db 'C:\BriteVan\wareki.mdb' "$top/003_BriteVan/data/wareki.sql"
+build_db 'c:\jalribex2004\jalribex2004.mdb' "$top/stubs/jalribex2004/jalribex2004.sql"
+[ -e 'C:\BriteVan\EchoBackUpData\BriteVan.ini' ] || cp "$top/003_BriteVan/data/BriteVan.ini" 'C:\BriteVan\EchoBackUpData\BriteVan.ini'
+[ -e 'C:\JALRIBEX2004\jalribex2004.ini' ] || cp "$top/stubs/jalribex2004/jalribex2004.ini" 'C:\JALRIBEX2004\jalribex2004.ini'
+
+# the other spellings of one file (Windows does not tell case apart)
+ln -sfn 'C:\BriteVan\BriteVan.mdb' 'c:\britevan\britevan.mdb'
+ln -sfn 'C:\BriteVan\BriteVan.mdb' 'c:\BriteVan\BriteVan.mdb'
+ln -sfn 'C:\BriteVan\csv.mdb' 'c:\BriteVan\csv.mdb'
+
+# mdbFieldAdd's Shell("C:\BriteVan\dataconv.exe") runs C:/BriteVan/dataconv.exe under this folder
+mkdir -p C:
+ln -sfn "$top/001_dataconv/src/bin/$bin" C:/BriteVan
+
+# UNLHA32.DLL, which frmSave copies into the system folder, as the installer put it
+cp -f "$top/003_BriteVan/src/bin/$bin/libunlha32.so" 'C:\BriteVan\UNLHA32.DLL'
+
+# blank report files to pick in the print dialogs (the report renderer is not rebuilt)
+for r in 回向名簿縦 回向簿5 受付台帳縦 申込確認連絡書 回向簿; do
+  [ -e "C:\\BriteVan\\Reports\\$r.rpt" ] || : > "C:\\BriteVan\\Reports\\$r.rpt"
+done
+
+# the registry key HKLM\SOFTWARE\BriteVan that the installer makes
+mkdir -p /etc/mono/registry/LocalMachine/software/britevan
