@@ -24,7 +24,10 @@ ln -sfn 'C:\BriteVan\BriteVan.mdb' 'c:\britevan\britevan.mdb'
 ln -sfn 'C:\BriteVan\BriteVan.mdb' 'c:\BriteVan\BriteVan.mdb'
 ln -sfn 'C:\BriteVan\csv.mdb' 'c:\BriteVan\csv.mdb'
 
-# mdbFieldAdd's Shell("C:\BriteVan\dataconv.exe") runs C:/BriteVan/dataconv.exe under this folder
+# the converter that mdbFieldAdd starts with Shell("C:\BriteVan\dataconv.exe"): Mono looks for an
+# executable file of that literal name, then runs C:/BriteVan/dataconv.exe under this folder
+chmod +x "$top/001_dataconv/src/bin/$bin/dataconv.exe"
+ln -sfn "$top/001_dataconv/src/bin/$bin/dataconv.exe" 'C:\BriteVan\dataconv.exe'
 mkdir -p C:
 ln -sfn "$top/001_dataconv/src/bin/$bin" C:/BriteVan
 
@@ -36,5 +39,8 @@ for r in 回向名簿縦 回向簿5 受付台帳縦 申込確認連絡書 回向
   [ -e "C:\\BriteVan\\Reports\\$r.rpt" ] || : > "C:\\BriteVan\\Reports\\$r.rpt"
 done
 
-# the registry key HKLM\SOFTWARE\BriteVan that the installer makes
-mkdir -p /etc/mono/registry/LocalMachine/software/britevan
+# the registry key HKLM\SOFTWARE\BriteVan that the installer makes, with the client label Seshu
+# (Mono keeps the registry in files)
+key=/etc/mono/registry/LocalMachine/software/britevan
+mkdir -p $key
+[ -e $key/values.xml ] || printf '<values>\n<value name="Seshu"\ntype="string">施主</value>\n</values>\n' > $key/values.xml

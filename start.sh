@@ -12,7 +12,14 @@ esac
 "$top/datafolder.sh" "$data"
 cd "$data"
 export LANG=ja_JP.UTF-8
-if [ -z "$DISPLAY" ]; then
-  exec xvfb-run -a mono "$top/$exe"
+# Mono names a process after its runtime binary, so the program runs in a copy of the runtime named
+# after it: then, as on Windows, Process.GetProcessesByName finds a running instance of it.
+runner="$data/.runtime/$1"
+if [ ! -x "$runner" ]; then
+  mkdir -p "$data/.runtime"
+  cp "$(readlink -f "$(command -v mono)")" "$runner"
 fi
-exec mono "$top/$exe"
+if [ -z "$DISPLAY" ]; then
+  exec xvfb-run -a "$runner" "$top/$exe"
+fi
+exec "$runner" "$top/$exe"

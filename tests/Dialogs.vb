@@ -5,7 +5,7 @@ Imports System.Reflection
 ''' Answers the modal dialogs a job shows, from a timer on the job's own thread, so that a test can
 ''' run a job from its button to its result. Answers are taken in order: a DialogResult presses
 ''' that button of a message box (or cancels a file dialog), a String is typed into a file dialog's
-''' name box and confirmed, and an Action(Of Form) is given the next other form that opens (it
+''' name box and confirmed, and a Sub(f As Form) is given the next other form that opens (it
 ''' should close the form). Forms open before the answers were given are left alone. The text of
 ''' every message box shown is kept in Messages.
 ''' </summary>
@@ -35,6 +35,12 @@ Public Class Dialogs
         Throw New MissingFieldException(target.GetType().Name, name)
     End Function
 
+    Public Sub Add(ParamArray answerList As Object())
+        For Each a As Object In answerList
+            answers.Enqueue(a)
+        Next
+    End Sub
+
     Private Function NextAnswer() As Object
         If answers.Count = 0 Then Return DialogResult.Cancel
         Return answers.Dequeue()
@@ -63,9 +69,9 @@ Public Class Dialogs
                         CType(Field(fileDialog, "cancelButton"), Button).PerformClick()
                     End If
                 Case Else
-                    If answers.Count = 0 OrElse Not TypeOf answers.Peek() Is Action(Of Form) Then Continue For
+                    If answers.Count = 0 OrElse Not TypeOf answers.Peek() Is [Delegate] Then Continue For
                     seen.Add(f)
-                    CType(answers.Dequeue(), Action(Of Form))(f)
+                    CType(answers.Dequeue(), [Delegate]).DynamicInvoke(f)
             End Select
             Return
         Next

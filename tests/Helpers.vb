@@ -1,6 +1,8 @@
 Imports System.Collections.Generic
 Imports Mono.Data.Sqlite
 
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' A fresh data folder laid out by datafolder.sh and made the working folder, with BriteVan.mdb,
 ''' csv.mdb and BriteVan.ini in place as after the first start; the test fills it with its rows.
@@ -34,19 +36,35 @@ Public Class DataFolder
         Return dir
     End Function
 
-    ''' <summary>Runs a program to its end and returns what it wrote; fails on a nonzero exit.</summary>
+    ''' <summary>
+    ''' Runs a program to its end and returns what it wrote; fails on a nonzero exit. The output is
+    ''' read as it comes, since a program it starts may keep the pipe open.
+    ''' </summary>
     Public Shared Function Run(ByVal program As String, ByVal args As String(), ByVal dir As String, Optional ByVal timeoutSeconds As Integer = 120) As String
         Dim info As New ProcessStartInfo(program, String.Join(" ", args.Select(Function(a) """" & a & """"))) With {
             .WorkingDirectory = dir, .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
-        Using p As Process = Process.Start(info)
-            Dim output As Threading.Tasks.Task(Of String) = p.StandardOutput.ReadToEndAsync()
-            Dim errors As Threading.Tasks.Task(Of String) = p.StandardError.ReadToEndAsync()
-            If Not p.WaitForExit(timeoutSeconds * 1000) Then
-                p.Kill()
-                Throw New TimeoutException(program & " " & String.Join(" ", args) & ": " & output.Result)
-            End If
-            If p.ExitCode <> 0 Then Throw New Exception(program & " failed: " & output.Result & errors.Result)
-            Return output.Result
+        Dim output As New Text.StringBuilder
+        Dim collect As DataReceivedEventHandler = Sub(sender, e)
+                                                      SyncLock output
+                                                          output.AppendLine(e.Data)
+                                                      End SyncLock
+                                                  End Sub
+        Using p As New Process With {.StartInfo = info}
+            AddHandler p.OutputDataReceived, collect
+            AddHandler p.ErrorDataReceived, collect
+            p.Start()
+            p.BeginOutputReadLine()
+            p.BeginErrorReadLine()
+            Dim ended As Boolean = p.WaitForExit(timeoutSeconds * 1000)
+            Threading.Thread.Sleep(300)
+            SyncLock output
+                If Not ended Then
+                    p.Kill()
+                    Throw New TimeoutException(program & " " & String.Join(" ", args) & ": " & output.ToString())
+                End If
+                If p.ExitCode <> 0 Then Throw New Exception(program & " failed: " & output.ToString())
+                Return output.ToString()
+            End SyncLock
         End Using
     End Function
 
@@ -54,7 +72,7 @@ Public Class DataFolder
     Public Function RunJob(ByVal job As String, ParamArray answers As String()) As List(Of String)
         Dim args As New List(Of String) From {IO.Path.Combine(BinDir, "Tests.exe"), job}
         args.AddRange(answers)
-        Return New List(Of String)(Run("mono", args.ToArray(), Path).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries))
+        Return Run("mono", args.ToArray(), Path).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(line) line.StartsWith("MESSAGE ") OrElse line = "DONE").ToList()
     End Function
 
     Public Shared Function Exec(ByVal db As String, ByVal sql As String, ParamArray values As Object()) As Integer
@@ -78,7 +96,14 @@ Public Class DataFolder
                 Next
                 Dim t As New DataTable()
                 Using rd As SqliteDataReader = cmd.ExecuteReader()
-                    t.Load(rd)
+                    For i As Integer = 0 To rd.FieldCount - 1
+                        t.Columns.Add(rd.GetName(i), GetType(Object))
+                    Next
+                    While rd.Read()
+                        Dim row(rd.FieldCount - 1) As Object
+                        rd.GetValues(row)
+                        t.Rows.Add(row)
+                    End While
                 End Using
                 Return t
             End Using

@@ -1,7 +1,7 @@
 Public Class frmMasterUser
     Private Shared ClassRegistryCommand As RegistryCommand
     ''' <summary>
-    ''' Shared, so once set it stays True for later instances of this form.
+    ''' Shared by every instance of this form; Load clears it for each opening.
     ''' </summary>
     Private Shared EditLineFlg As Boolean = False
 
@@ -43,7 +43,7 @@ Public Class frmMasterUser
 
     Private Sub RegisterInitialValues()
         Try
-            Dim initFileName As Object = GetAppPath() & "\BriteVan.ini"
+            Dim initFileName As Object = MainPath & "\BriteVan.ini"
             ' Only the two entries go to the Startup section; the client name is stored
             ' separately.
             WritePrivateProfileString("Startup", "Moji1", Me.txtMoji1.Text.ToString, initFileName.ToString)
@@ -54,6 +54,7 @@ Public Class frmMasterUser
     End Sub
 
     Private Sub frmMasterUser_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        EditLineFlg = False
         FormInitINIFileDataSet()
 
         Call INIFileRead()
