@@ -3,7 +3,8 @@ Imports System.Reflection
 
 ''' <summary>
 ''' Answers the modal dialogs a job shows, from a timer on the job's own thread, so that a test can
-''' run a job from its button to its result. Answers are taken in order: a DialogResult presses
+''' run a job from its button to its result; a click or check runs after the tick, so that the
+''' dialogs it opens are answered too. Answers are taken in order: a DialogResult presses
 ''' that button of a message box (or cancels a file dialog), a String is typed into a file dialog's
 ''' name box and confirmed, and a Sub(f As Form) is given the next other form that opens (it
 ''' should close the form). Forms open before the answers were given are left alone. The text of
@@ -62,16 +63,14 @@ Public Class Dialogs
                     seen.Add(f)
                     Dim fileDialog As Object = Field(f, "owner")
                     Dim path As Object = NextAnswer()
-                    If TypeOf path Is String Then
-                        CType(Field(fileDialog, "fileNameComboBox"), ComboBox).Text = CStr(path)
-                        CType(Field(fileDialog, "openSaveButton"), Button).PerformClick()
-                    Else
-                        CType(Field(fileDialog, "cancelButton"), Button).PerformClick()
-                    End If
+                    Dim button As Button = CType(Field(fileDialog, If(TypeOf path Is String, "openSaveButton", "cancelButton")), Button)
+                    If TypeOf path Is String Then CType(Field(fileDialog, "fileNameComboBox"), ComboBox).Text = CStr(path)
+                    f.BeginInvoke(New MethodInvoker(AddressOf button.PerformClick))
                 Case Else
                     If answers.Count = 0 OrElse Not TypeOf answers.Peek() Is [Delegate] Then Continue For
                     seen.Add(f)
-                    CType(answers.Dequeue(), [Delegate]).DynamicInvoke(f)
+                    Dim action As [Delegate] = CType(answers.Dequeue(), [Delegate])
+                    f.BeginInvoke(New MethodInvoker(Sub() action.DynamicInvoke(f)))
             End Select
             Return
         Next
