@@ -357,6 +357,7 @@ Public Class frmCSV
             strTarget = CheckedListBox1.SelectedItem.ToString()
             '一つ上の項目を値のみ一つ下の項目にコピーする
             strTemp = CheckedListBox1.Items(intTarget).ToString()
+            Dim tempChecked As Boolean = CheckedListBox1.GetItemChecked(intTarget)
             ' 選択されている項目の前に挿入する 
             CheckedListBox1.Items.Insert(intTarget, strTarget)
             '値のコピー
@@ -375,6 +376,11 @@ Public Class frmCSV
 
             ' 古いアイテムは削除する(明示的に) 
             Me.CheckedListBox1.Items.RemoveAt(intTarget + 2)
+
+            ' Mono keeps an item's check by its text, so removing the copies above also cleared the
+            ' checks of the two items moved: they are set again as the move leaves them.
+            CheckedListBox1.SetItemChecked(intTarget, True)
+            CheckedListBox1.SetItemChecked(intTarget + 1, tempChecked)
 
             ' 移動した選択中アイテムを選択状態にする 
             Me.CheckedListBox1.SetSelected(intTarget, True)
@@ -413,6 +419,10 @@ Public Class frmCSV
 
         ' 古いアイテムは削除する(明示的に) 
         CheckedListBox1.Items.RemoveAt(intTarget + 1)
+
+        ' As in Button3_Click, the checks Mono cleared with the removals are set again.
+        CheckedListBox1.SetItemChecked(intTarget - 1, True)
+        CheckedListBox1.SetItemChecked(intTarget, True)
 
         ' 移動した選択中アイテムを選択状態にする 
         CheckedListBox1.SetSelected(intTarget, True)
