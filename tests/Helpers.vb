@@ -42,7 +42,8 @@ Public Class DataFolder
     ''' </summary>
     Public Shared Function Run(ByVal program As String, ByVal args As String(), ByVal dir As String, Optional ByVal timeoutSeconds As Integer = 120) As String
         Dim info As New ProcessStartInfo(program, String.Join(" ", args.Select(Function(a) """" & a & """"))) With {
-            .WorkingDirectory = dir, .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+            .WorkingDirectory = dir, .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True,
+            .StandardOutputEncoding = Text.Encoding.UTF8, .StandardErrorEncoding = Text.Encoding.UTF8}
         Dim output As New Text.StringBuilder
         Dim collect As DataReceivedEventHandler = Sub(sender, e)
                                                       SyncLock output

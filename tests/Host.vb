@@ -6,6 +6,7 @@
 Module Host
     Sub Main(ByVal args As String())
         Dialogs.Echo = True
+        Console.OutputEncoding = Text.Encoding.UTF8
         Dim answers As Object() = args.Skip(1).Select(Function(a) If([Enum].IsDefined(GetType(DialogResult), a), CObj([Enum].Parse(GetType(DialogResult), a)), a)).ToArray()
         Using d As New Dialogs(answers)
             Select Case args(0)
