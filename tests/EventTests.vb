@@ -6,10 +6,6 @@ Imports Xunit
 ''' </summary>
 Public Class EventTests
 
-    Private Shared Function Rows(ByVal sql As String) As String
-        Return String.Join(",", DataFolder.Table(DataFolder.Echo, sql).Rows.Cast(Of DataRow)().Select(Function(r) String.Join("|", r.ItemArray)))
-    End Function
-
     Private Shared Function OpenEventMaster(ByVal edit As Boolean, Optional ByVal id As Long = 0) As BriteVan.frmGyoujiEdit
         BriteVan.Module1.KB = edit
         BriteVan.Module1.ID = id
@@ -46,9 +42,9 @@ Public Class EventTests
             d.Add(DialogResult.Yes, DialogResult.OK)
             f.btnRegister.PerformClick()
             Assert.Equal({"登録しますか？", "登録しますか？", "『 yyyy/MM/dd 』形式で入力して下さい。"}, d.Messages)
-            Assert.Equal("1|" & Temple.EventName & ",2|盂蘭盆会", Rows("SELECT ID, EchoName FROM MasterGyouji ORDER BY ID"))
+            Assert.Equal("1|" & Temple.EventName & ",2|盂蘭盆会", DataFolder.Rows("SELECT ID, EchoName FROM MasterGyouji ORDER BY ID"))
             Assert.Equal("2026-08-13 00:00:00|2026-08-14 00:00:00|2026-08-15 00:00:00|塔婆|御斎|2",
-                         Rows("SELECT JisshiDate1 || '', JisshiDate2 || '', JisshiDate3 || '', ToubaName1, Koumoku1, DisplayOrderNo FROM MasterGyouji WHERE ID = 2"))
+                         DataFolder.Rows("SELECT JisshiDate1 || '', JisshiDate2 || '', JisshiDate3 || '', ToubaName1, Koumoku1, DisplayOrderNo FROM MasterGyouji WHERE ID = 2"))
 
             f = OpenEventMaster(True, 2)
             Assert.Equal({"2", "盂蘭盆会", New Date(2026, 8, 14).ToShortDateString, "塔婆", "御斎", "2"}, {f.lblID.Text, f.txtEchoName.Text, f.txtDate2.Text, f.txtTouba1.Text, f.txtKoumoku1.Text, f.txtDisplayOrderNo.Text})
@@ -57,7 +53,7 @@ Public Class EventTests
             d.Add(DialogResult.Yes)
             f.btnRegister.PerformClick()
             Assert.Equal("1|" & Temple.EventName & "|2026-03-20 00:00:00||1,2|盂蘭盆施餓鬼会|2026-08-13 00:00:00||2",
-                         Rows("SELECT ID, EchoName, JisshiDate1 || '', JisshiDate3 || '', DisplayOrderNo FROM MasterGyouji ORDER BY ID"))
+                         DataFolder.Rows("SELECT ID, EchoName, JisshiDate1 || '', JisshiDate3 || '', DisplayOrderNo FROM MasterGyouji ORDER BY ID"))
         End Using
     End Sub
 
@@ -76,16 +72,16 @@ Public Class EventTests
                 f.btnRegister.PerformClick()
             Next
             Assert.Equal({"行事名を入力して下さい。", "同じ行事名が存在します。行事名を変更して下さい。", "表示順は数値で入力して下さい。"}, d.Messages)
-            Assert.Equal("1", Rows("SELECT COUNT(*) FROM MasterGyouji"))
+            Assert.Equal("1", DataFolder.Rows("SELECT COUNT(*) FROM MasterGyouji"))
 
             f.txtDisplayOrderNo.Text = ""
             d.Add(DialogResult.Yes)
             f.btnRegister.PerformClick()
             Assert.Equal(Temple.EventName & "のデータをコピーして新しい行事を作成します。" & vbCr & "よろしいですか？(元のデータは残ります)", d.Messages.Last())
-            Assert.Equal("2|秋季彼岸会|2", Rows("SELECT ID, EchoName, DisplayOrderNo FROM MasterGyouji WHERE ID = 2"))
-            Assert.Equal("3|2|10|山田　太郎,4|2|20|鈴木　花子", Rows("SELECT ID, GyoujiID, HouseNo, Seshu FROM EchoBeliever WHERE GyoujiID = 2 ORDER BY ID"))
-            Assert.Equal("4|3|釈一郎,5|3|釈花子,6|4|釈次郎", Rows("SELECT ID, BelieverID, Kaimyou FROM EchoList WHERE GyoujiID = 2 ORDER BY ID"))
-            Assert.Equal("3", Rows("SELECT COUNT(*) FROM EchoList WHERE GyoujiID = 1"))
+            Assert.Equal("2|秋季彼岸会|2", DataFolder.Rows("SELECT ID, EchoName, DisplayOrderNo FROM MasterGyouji WHERE ID = 2"))
+            Assert.Equal("3|2|10|山田　太郎,4|2|20|鈴木　花子", DataFolder.Rows("SELECT ID, GyoujiID, HouseNo, Seshu FROM EchoBeliever WHERE GyoujiID = 2 ORDER BY ID"))
+            Assert.Equal("4|3|釈一郎,5|3|釈花子,6|4|釈次郎", DataFolder.Rows("SELECT ID, BelieverID, Kaimyou FROM EchoList WHERE GyoujiID = 2 ORDER BY ID"))
+            Assert.Equal("3", DataFolder.Rows("SELECT COUNT(*) FROM EchoList WHERE GyoujiID = 1"))
         End Using
     End Sub
 
@@ -127,7 +123,7 @@ Public Class EventTests
             f.txtEchoName.Text = "年回法要"
             d.Add(DialogResult.Yes)
             f.btnRegister.PerformClick()
-            Assert.Equal("1", Rows("SELECT COUNT(*) FROM MasterGyouji"))
+            Assert.Equal("1", DataFolder.Rows("SELECT COUNT(*) FROM MasterGyouji"))
             Assert.True(f.Visible)
 
             WritePastRegister()
@@ -137,11 +133,11 @@ Public Class EventTests
             f.txtEchoName.Text = "年回法要"
             f.btnRegister.PerformClick()
             Assert.Equal({"過去帳のデータをコピーして新しい行事を作成します。よろしいですか？", "同じ行事名が存在します。行事名を変更して下さい。", "過去帳のデータをコピーして新しい行事を作成します。よろしいですか？"}, d.Messages)
-            Assert.Equal("2|年回法要|2", Rows("SELECT ID, EchoName, DisplayOrderNo FROM MasterGyouji WHERE ID = 2"))
-            Assert.Equal("3|2|10|山田　正一|ヤマダ ショウイチ|山田屋,4|2|30|佐藤　一|サトウ ハジメ|", Rows("SELECT ID, GyoujiID, HouseNo, Seshu, SeshuKana, Yagou FROM EchoBeliever WHERE GyoujiID = 2 ORDER BY ID"))
+            Assert.Equal("2|年回法要|2", DataFolder.Rows("SELECT ID, EchoName, DisplayOrderNo FROM MasterGyouji WHERE ID = 2"))
+            Assert.Equal("3|2|10|山田　正一|ヤマダ ショウイチ|山田屋,4|2|30|佐藤　一|サトウ ハジメ|", DataFolder.Rows("SELECT ID, GyoujiID, HouseNo, Seshu, SeshuKana, Yagou FROM EchoBeliever WHERE GyoujiID = 2 ORDER BY ID"))
             Assert.Equal("4|3|釈正信|2020-01-15 00:00:00|201,5|3|釈妙華||202,6|4|釈浄水|2019-06-01 00:00:00|203",
-                         Rows("SELECT ID, BelieverID, Kaimyou, DeathDate || '', OldID FROM EchoList WHERE GyoujiID = 2 ORDER BY ID"))
-            Assert.Equal("2026-03-20 00:00:00", Rows("SELECT DISTINCT JisshiDate2 || '' FROM EchoList WHERE GyoujiID = 2"))
+                         DataFolder.Rows("SELECT ID, BelieverID, Kaimyou, DeathDate || '', OldID FROM EchoList WHERE GyoujiID = 2 ORDER BY ID"))
+            Assert.Equal("2026-03-20 00:00:00", DataFolder.Rows("SELECT DISTINCT JisshiDate2 || '' FROM EchoList WHERE GyoujiID = 2"))
         End Using
     End Sub
 End Class

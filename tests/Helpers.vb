@@ -76,39 +76,42 @@ Public Class DataFolder
         Return Run("mono", args.ToArray(), Path).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(line) line.StartsWith("MESSAGE ") OrElse line = "DONE").ToList()
     End Function
 
+    Private Shared Function Command(ByVal con As SqliteConnection, ByVal sql As String, ByVal values As Object()) As SqliteCommand
+        Dim cmd As New SqliteCommand(sql, con)
+        For Each v As Object In values
+            cmd.Parameters.Add(New SqliteParameter With {.Value = v})
+        Next
+        Return cmd
+    End Function
+
     Public Shared Function Exec(ByVal db As String, ByVal sql As String, ParamArray values As Object()) As Integer
-        Using con As New SqliteConnection("Data Source=" & db)
+        Using con As New SqliteConnection("Data Source=" & db), cmd As SqliteCommand = Command(con, sql, values)
             con.Open()
-            Using cmd As New SqliteCommand(sql, con)
-                For Each v As Object In values
-                    cmd.Parameters.Add(New SqliteParameter With {.Value = v})
-                Next
-                Return cmd.ExecuteNonQuery()
-            End Using
+            Return cmd.ExecuteNonQuery()
         End Using
     End Function
 
     Public Shared Function Table(ByVal db As String, ByVal sql As String, ParamArray values As Object()) As DataTable
-        Using con As New SqliteConnection("Data Source=" & db)
+        Using con As New SqliteConnection("Data Source=" & db), cmd As SqliteCommand = Command(con, sql, values)
             con.Open()
-            Using cmd As New SqliteCommand(sql, con)
-                For Each v As Object In values
-                    cmd.Parameters.Add(New SqliteParameter With {.Value = v})
+            Dim t As New DataTable()
+            Using rd As SqliteDataReader = cmd.ExecuteReader()
+                For i As Integer = 0 To rd.FieldCount - 1
+                    t.Columns.Add(rd.GetName(i), GetType(Object))
                 Next
-                Dim t As New DataTable()
-                Using rd As SqliteDataReader = cmd.ExecuteReader()
-                    For i As Integer = 0 To rd.FieldCount - 1
-                        t.Columns.Add(rd.GetName(i), GetType(Object))
-                    Next
-                    While rd.Read()
-                        Dim row(rd.FieldCount - 1) As Object
-                        rd.GetValues(row)
-                        t.Rows.Add(row)
-                    End While
-                End Using
-                Return t
+                While rd.Read()
+                    Dim row(rd.FieldCount - 1) As Object
+                    rd.GetValues(row)
+                    t.Rows.Add(row)
+                End While
             End Using
+            Return t
         End Using
+    End Function
+
+    ''' <summary>BriteVan.mdb's rows for sql as text: fields joined by |, rows by a comma.</summary>
+    Public Shared Function Rows(ByVal sql As String) As String
+        Return String.Join(",", Table(Echo, sql).Rows.Cast(Of DataRow)().Select(Function(r) String.Join("|", r.ItemArray)))
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -72,10 +72,10 @@ Public Class MdbFieldAddTests
             Next
             Assert.Equal("TEXT(2)", DataFolder.Table(DataFolder.Echo, "SELECT type FROM pragma_table_info('EchoQuery') WHERE name = 'ZokumyoEchoKB'").Rows(0)(0))
             Assert.Equal(1L, DataFolder.Table(DataFolder.Echo, "SELECT pk FROM pragma_table_info('MasterSummary') WHERE name = 'ID'").Rows(0)(0))
-            Assert.Equal("1|令和,2|平成", String.Join(",", DataFolder.Table(DataFolder.Echo, "SELECT ID || '|' || SummaryName FROM MasterSummary ORDER BY ID").Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString())))
+            Assert.Equal("1|令和,2|平成", DataFolder.Rows("SELECT ID, SummaryName FROM MasterSummary ORDER BY ID"))
             ' The household that no EchoList row uses (ID 3) is gone; Yagou and Hyoujijun are filled.
-            Assert.Equal("1|山田屋|1,2||2", String.Join(",", DataFolder.Table(DataFolder.Echo, "SELECT ID || '|' || Yagou || '|' || Hyoujijun FROM EchoBeliever ORDER BY ID").Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString())))
-            Assert.Equal("3|0|0|0|0|3,5|0|0|0|0|5", String.Join(",", DataFolder.Table(DataFolder.Echo, "SELECT ID || '|' || ToubaKingaku1 || '|' || ToubaKingaku2 || '|' || ToubaKingaku3 || '|' || ToubaKingaku4 || '|' || DisplayOrderNo FROM MasterGyouji ORDER BY ID").Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString())))
+            Assert.Equal("1|山田屋|1,2||2", DataFolder.Rows("SELECT ID, Yagou, Hyoujijun FROM EchoBeliever ORDER BY ID"))
+            Assert.Equal("3|0|0|0|0|3,5|0|0|0|0|5", DataFolder.Rows("SELECT ID, ToubaKingaku1, ToubaKingaku2, ToubaKingaku3, ToubaKingaku4, DisplayOrderNo FROM MasterGyouji ORDER BY ID"))
             Assert.Single(IO.Directory.GetFiles(".", "C:\BriteVan\BriteVan2*.mdb"))
 
             Dim before As String = Contents()
