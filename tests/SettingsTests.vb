@@ -79,26 +79,48 @@ Public Class SettingsTests
         End Using
     End Sub
 
+    ''' <summary>Each key with its default, as KEY=DEFAULT, for both programs' InitialValues.</summary>
+    Private Shared ReadOnly BriteVanKeys As String() = {"Moji1=整理番号", "Moji2=地区名", "BelBochi=墓地名", "SortSaveEcho=EchoList.ID, EchoList.ID, EchoList.ID",
+                                                        "EchoFileName=c:\BriteVan\BriteVan.mdb", "CSVFileName=c:\BriteVan\csv.mdb", "DataDir=c:\BriteVan"}
+    Private Shared ReadOnly BriteVanJalribexKeys As String() = {"AppName=", "CultName=", "TeraName=", "Yobina=", "JalribexFileName=c:\jalribex2004\jalribex2004.mdb",
+                                                                "GenzaiFileName=c:\jalribex2004\Genzai2004.mdb", "RDate=", "RKingaku1=", "RKingaku2=", "RName=", "RUchiwake1=",
+                                                                "RUchiwake2=", "RUchiwake3=", "RUchiwake4=", "RUchiwake5=", "RUchiwake6=", "RYakushoku=", "KyounenName=享年",
+                                                                "MeinichiName=命日", "CSVFileName=c:\jalribex2004\csv.mdb", "DataDir=c:\jalribex2004"}
+    Private Shared ReadOnly MdbFieldAddKeys As String() = {"Moji1=整理番号", "Moji2=地区名", "SortSaveEcho=EchoList.ID, EchoList.ID, EchoList.ID", "EchoFileName=c:\BriteVan\BriteVan.mdb",
+                                                           "AtenaFileName=c:\BriteVan\Atena.mdb", "CSVFileName=c:\BriteVan\csv.mdb", "DataDir=c:\BriteVan"}
+    Private Shared ReadOnly MdbFieldAddJalribexKeys As String() = {"AppName=", "TeraName=", "JalribexFileName=c:\jalribex2004\jalribex2004.mdb", "HoudicFileName=c:\jalribex2004\houdic2004.mdb",
+                                                                   "GenzaiFileName=c:\jalribex2004\Genzai2004.mdb", "KeiriAFileName=c:\jalribex2004\JalribexKeiriA.mdb",
+                                                                   "KeiriBFileName=c:\jalribex2004\JalribexKeiriB.mdb", "KeiriFileName=c:\jalribex2004\JalribexKeiri.mdb",
+                                                                   "IEFileName=c:\jalribex2004\IE.mdb", "ZaisanFileName=c:\jalribex2004\Zaisan.mdb", "KaihiFileName=c:\jalribex2004\Kaihi.mdb",
+                                                                   "AtenaFileName=c:\BriteVan\Atena.mdb", "MiraiFileName=c:\jalribex2004\Mirai.mdb", "SqldataFileName=c:\jalribex2004\Sqldata.mdb",
+                                                                   "CSVFileName=c:\jalribex2004\csv.mdb", "UnPaymentFileName=c:\jalribex2004\jalribex.mdb", "DataDir=c:\jalribex2004"}
+
     <Fact>
-    Public Sub InitialValuesGiveTheFileValueOrTheDefault()
+    Public Sub EachSettingKeyGivesTheFileValueOrItsDefault()
         Using folder As New DataFolder()
-            Assert.Equal("C:\BriteVan\BriteVan.mdb", BriteVan.InitialValues.Ini_InitialValues("EchoFileName"))
-            Assert.Equal("C:\BriteVan\BriteVan.mdb", mdbFieldAdd.InitialValues.Ini_InitialValues("EchoFileName"))
-            Assert.Equal("戒名", BriteVan.InitialValues.IniJalribex_InitialValues("CultName"))
-            Assert.Equal("〇〇寺", mdbFieldAdd.InitialValues.IniJalribex_InitialValues("TeraName"))
+            Dim readers As New List(Of Tuple(Of Func(Of String, Object), String()))
+            readers.Add(Tuple.Create(New Func(Of String, Object)(AddressOf BriteVan.InitialValues.Ini_InitialValues), BriteVanKeys))
+            readers.Add(Tuple.Create(New Func(Of String, Object)(AddressOf BriteVan.InitialValues.IniJalribex_InitialValues), BriteVanJalribexKeys))
+            readers.Add(Tuple.Create(New Func(Of String, Object)(AddressOf mdbFieldAdd.InitialValues.Ini_InitialValues), MdbFieldAddKeys))
+            readers.Add(Tuple.Create(New Func(Of String, Object)(AddressOf mdbFieldAdd.InitialValues.IniJalribex_InitialValues), MdbFieldAddJalribexKeys))
+            Dim names As Func(Of String(), IEnumerable(Of String)) = Function(keys) keys.Select(Function(k) k.Substring(0, k.IndexOf("="c)))
+            IO.File.WriteAllLines("C:\BriteVan\BriteVan.ini", {"[Startup]"}.Concat(names(BriteVanKeys).Concat(names(MdbFieldAddKeys)).Distinct().Select(Function(k) k & "=値" & k)))
+            IO.File.WriteAllLines("C:\JALRIBEX2004\jalribex2004.ini", {"[startup]", "RChiku=False"}.Concat(names(BriteVanJalribexKeys).Concat(names(MdbFieldAddJalribexKeys)).Distinct().Select(Function(k) k.ToLower() & " = 値" & k)))
+            For Each reader In readers
+                Assert.All(names(reader.Item2), Sub(k) Assert.Equal("値" & k, reader.Item1(k)))
+            Next
+            Assert.Equal(False, BriteVan.InitialValues.IniJalribex_InitialValues("RChiku"))
+
+            IO.File.Delete("C:\BriteVan\BriteVan.ini")
+            IO.File.Delete("C:\JALRIBEX2004\jalribex2004.ini")
+            For Each reader In readers
+                Assert.All(reader.Item2, Sub(k) Assert.Equal(k.Substring(k.IndexOf("="c) + 1), reader.Item1(k.Substring(0, k.IndexOf("="c)))))
+            Next
             Assert.Equal(True, BriteVan.InitialValues.IniJalribex_InitialValues("RChiku"))
+            Assert.Equal("C:\Program Files\otoba3\otoba.mdb", BriteVan.InitialValues.IniJalribex_InitialValues("otobaFileName"))
+            Assert.Equal("C:\Program Files\otoba3\otoba3.exe", mdbFieldAdd.InitialValues.IniJalribex_InitialValues("otobaReName"))
             Assert.Null(BriteVan.InitialValues.Ini_InitialValues("NoSuchKey"))
             Assert.Null(mdbFieldAdd.InitialValues.IniJalribex_InitialValues("NoSuchKey"))
-
-            IO.File.WriteAllText("C:\JALRIBEX2004\jalribex2004.ini", "[startup]" & vbCrLf & "RChiku=False" & vbCrLf & "cultname = ""法名""" & vbCrLf)
-            IO.File.Delete("C:\BriteVan\BriteVan.ini")
-            Assert.Equal(False, BriteVan.InitialValues.IniJalribex_InitialValues("RChiku"))
-            Assert.Equal("法名", BriteVan.InitialValues.IniJalribex_InitialValues("CultName"))
-            Assert.Equal("", BriteVan.InitialValues.IniJalribex_InitialValues("TeraName"))
-            Assert.Equal("享年", BriteVan.InitialValues.IniJalribex_InitialValues("KyounenName"))
-            Assert.Equal("c:\BriteVan\BriteVan.mdb", BriteVan.InitialValues.Ini_InitialValues("EchoFileName"))
-            Assert.Equal("整理番号", mdbFieldAdd.InitialValues.Ini_InitialValues("Moji1"))
-            Assert.Equal("c:\BriteVan\Atena.mdb", mdbFieldAdd.InitialValues.IniJalribex_InitialValues("AtenaFileName"))
         End Using
     End Sub
 End Class
