@@ -2,7 +2,7 @@
 # Lays out the folder the three programs run in (default ./run). Under Mono a '\' is part of a file
 # name, so each file the code names, such as C:\BriteVan\BriteVan.mdb, is one file of that literal
 # name here; the other spellings the code uses link to it. Databases are built from their shipped
-# schemas where missing. Run ./build.sh first: the data folder links to the built programs.
+# schemas where missing. Build first (dotnet build): the data folder links to the built programs.
 set -e
 top=$(cd "$(dirname "$0")" && pwd)
 data=${1:-$top/run}

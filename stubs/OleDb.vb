@@ -165,9 +165,6 @@ Namespace Global.System.Data.OleDb
         Private transactionValue As DbTransaction
         Private parameterList As New OleDbParameterCollection()
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal cmdText As String, ByVal connection As OleDbConnection)
             text = cmdText
             con = connection
@@ -186,15 +183,6 @@ Namespace Global.System.Data.OleDb
         Public Overrides Property CommandType() As CommandType = CommandType.Text
         Public Overrides Property DesignTimeVisible() As Boolean
         Public Overrides Property UpdatedRowSource() As UpdateRowSource = UpdateRowSource.Both
-
-        Public Shadows Property Connection() As OleDbConnection
-            Get
-                Return con
-            End Get
-            Set(ByVal value As OleDbConnection)
-                con = value
-            End Set
-        End Property
 
         Protected Overrides Property DbConnection() As DbConnection
             Get
