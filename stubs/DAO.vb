@@ -72,21 +72,21 @@ Namespace Global.DAO
                 If list.Count = 0 Then
                     Throw New ArgumentException("この名前に対応する項目がコレクションにありません。 (" & Name & ")")
                 End If
-                Return New TableDef(list)
+                Return New TableDef(New Fields(list))
             End Get
         End Property
     End Class
 
     Public Class TableDef
-        Private list As List(Of Field)
+        Private fieldsValue As Fields
 
-        Friend Sub New(ByVal fieldList As List(Of Field))
-            list = fieldList
+        Friend Sub New(ByVal tableFields As Fields)
+            fieldsValue = tableFields
         End Sub
 
         Public ReadOnly Property Fields() As Fields
             Get
-                Return New Fields(list)
+                Return fieldsValue
             End Get
         End Property
     End Class

@@ -230,9 +230,10 @@ Namespace Global.System.Data.OleDb
         ''' </summary>
         Public Overrides Function ExecuteNonQuery() As Integer
             Dim sqliteCon As SqliteConnection = con.Sqlite
+            Dim sql As String = JetSql.TranslateWords(text)
             Dim count As Integer
-            If JetSql.RunSpecial(sqliteCon, text, count) Then Return count
-            Using cmd As SqliteCommand = CreateSqliteCommand(sqliteCon)
+            If JetSql.RunSpecial(sqliteCon, sql, count) Then Return count
+            Using cmd As SqliteCommand = CreateSqliteCommand(sqliteCon, sql)
                 Return cmd.ExecuteNonQuery()
             End Using
         End Function
@@ -246,16 +247,17 @@ Namespace Global.System.Data.OleDb
 
         Protected Overrides Function ExecuteDbDataReader(ByVal behavior As CommandBehavior) As DbDataReader
             Dim sqliteCon As SqliteConnection = con.Sqlite
+            Dim sql As String = JetSql.TranslateWords(text)
             Dim count As Integer
-            If JetSql.RunSpecial(sqliteCon, text, count) Then
+            If JetSql.RunSpecial(sqliteCon, sql, count) Then
                 Return New DataTable().CreateDataReader()
             End If
-            Dim cmd As SqliteCommand = CreateSqliteCommand(sqliteCon)
+            Dim cmd As SqliteCommand = CreateSqliteCommand(sqliteCon, sql)
             Return cmd.ExecuteReader(behavior And Not CommandBehavior.CloseConnection)
         End Function
 
-        Private Function CreateSqliteCommand(ByVal sqliteCon As SqliteConnection) As SqliteCommand
-            Dim cmd As New SqliteCommand(JetSql.Translate(text), sqliteCon)
+        Private Function CreateSqliteCommand(ByVal sqliteCon As SqliteConnection, ByVal sql As String) As SqliteCommand
+            Dim cmd As New SqliteCommand(JetSql.Translate(sql), sqliteCon)
             For Each p As OleDbParameter In parameterList
                 cmd.Parameters.Add(New SqliteParameter With {.Value = If(p.Value, DBNull.Value)})
             Next
@@ -454,11 +456,10 @@ Namespace Global.System.Data.OleDb
         End Sub
 
         ''' <summary>
-        ''' #date# literals, True and False, and TEXT(n) WITH COMPRESSION, in every statement; for
-        ''' UPDATE, Table.Column on the left of SET and Jet's UPDATE a LEFT JOIN b ON ... SET.
+        ''' For UPDATE, Table.Column on the left of SET and Jet's UPDATE a LEFT JOIN b ON ... SET, in
+        ''' a statement whose words are already translated.
         ''' </summary>
         Friend Shared Function Translate(ByVal sql As String) As String
-            sql = OutsideQuotes(sql, AddressOf TranslateWords)
             Dim m As Match = UpdateJoin.Match(sql)
             If m.Success Then
                 Dim sets As New List(Of String)
@@ -482,10 +483,9 @@ Namespace Global.System.Data.OleDb
         ''' <summary>
         ''' Runs the statements SQLite cannot take as one: ALTER TABLE ADD of several columns (all or
         ''' none, failing when one exists), ALTER COLUMN and SELECT * INTO from another file.
-        ''' Returns False for any other statement.
+        ''' Returns False for any other statement. Its words are already translated.
         ''' </summary>
         Friend Shared Function RunSpecial(ByVal con As SqliteConnection, ByVal sql As String, ByRef count As Integer) As Boolean
-            sql = OutsideQuotes(sql, AddressOf TranslateWords)
             count = 0
             Dim m As Match = AlterAdd.Match(sql)
             If m.Success Then
@@ -589,8 +589,12 @@ Namespace Global.System.Data.OleDb
             End Using
         End Sub
 
-        Private Shared Function TranslateWords(ByVal sql As String) As String
-            Return Words.Replace(sql, AddressOf TranslateWord)
+        ''' <summary>
+        ''' #date# literals, True and False, and TEXT(n) WITH COMPRESSION, outside quotes: what every
+        ''' statement needs.
+        ''' </summary>
+        Friend Shared Function TranslateWords(ByVal sql As String) As String
+            Return OutsideQuotes(sql, Function(part) Words.Replace(part, AddressOf TranslateWord))
         End Function
 
         Private Shared Function TranslateWord(ByVal m As Match) As String
