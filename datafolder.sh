@@ -34,10 +34,13 @@ ln -sfn "$top/001_dataconv/src/bin/$bin" C:/BriteVan
 # UNLHA32.DLL, which frmSave copies into the system folder, as the installer put it
 cp -f "$top/003_BriteVan/src/bin/$bin/libunlha32.so" 'C:\BriteVan\UNLHA32.DLL'
 
-# blank report files to pick in the print dialogs (the report renderer is not rebuilt)
+# blank report files to pick in the print dialogs (the report renderer is not rebuilt), in the
+# folder the menu's dialog opens (ReportsPath); frmPrintFile's spelling links to it
+mkdir -p 'C:\BriteVan\Reports'
 for r in 回向名簿縦 回向簿5 受付台帳縦 申込確認連絡書 回向簿; do
-  [ -e "C:\\BriteVan\\Reports\\$r.rpt" ] || : > "C:\\BriteVan\\Reports\\$r.rpt"
+  [ -e "C:\\BriteVan\\Reports/$r.rpt" ] || : > "C:\\BriteVan\\Reports/$r.rpt"
 done
+ln -sfn 'C:\BriteVan\Reports' 'c:\BriteVan\reports\'
 
 # the registry key HKLM\SOFTWARE\BriteVan that the installer makes, with the client label Seshu
 # (Mono keeps the registry in files)

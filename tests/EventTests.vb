@@ -117,27 +117,32 @@ Public Class EventTests
     Public Sub NewEventFromThePastRegister()
         Using folder As New DataFolder(), d As New Dialogs()
             Temple.Start()
-            Temple.OpenMenu().Close()
-            Dim f As New BriteVan.frmCreateEventFromPastBook
-            f.Show()
-            f.txtEchoName.Text = "年回法要"
-            d.Add(DialogResult.Yes)
-            f.btnRegister.PerformClick()
-            Assert.Equal("1", DataFolder.Rows("SELECT COUNT(*) FROM MasterGyouji"))
-            Assert.True(f.Visible)
+            Dim menu As New BriteVan.Menu
+            menu.Show()
+            Dim openAfterEmptyRegister As Boolean
+            d.Add(Sub(f As Form)
+                      Dim past As BriteVan.frmCreateEventFromPastBook = CType(f, BriteVan.frmCreateEventFromPastBook)
+                      past.txtEchoName.Text = "年回法要"
+                      d.Add(DialogResult.Yes)
+                      past.btnRegister.PerformClick()
+                      openAfterEmptyRegister = DataFolder.Rows("SELECT COUNT(*) FROM MasterGyouji") = "1" AndAlso past.Visible
 
-            WritePastRegister()
-            f.txtEchoName.Text = Temple.EventName
-            d.Add(DialogResult.OK, DialogResult.Yes)
-            f.btnRegister.PerformClick()
-            f.txtEchoName.Text = "年回法要"
-            f.btnRegister.PerformClick()
+                      WritePastRegister()
+                      past.txtEchoName.Text = Temple.EventName
+                      d.Add(DialogResult.OK, DialogResult.Yes)
+                      past.btnRegister.PerformClick()
+                      past.txtEchoName.Text = "年回法要"
+                      past.btnRegister.PerformClick()
+                      f.Close()
+                  End Sub)
+            menu.btnPastBook.PerformClick()
+            Assert.True(openAfterEmptyRegister)
             Assert.Equal({"過去帳のデータをコピーして新しい行事を作成します。よろしいですか？", "同じ行事名が存在します。行事名を変更して下さい。", "過去帳のデータをコピーして新しい行事を作成します。よろしいですか？"}, d.Messages)
             Assert.Equal("2|年回法要|2", DataFolder.Rows("SELECT ID, EchoName, DisplayOrderNo FROM MasterGyouji WHERE ID = 2"))
             Assert.Equal("3|2|10|山田　正一|ヤマダ ショウイチ|山田屋,4|2|30|佐藤　一|サトウ ハジメ|", DataFolder.Rows("SELECT ID, GyoujiID, HouseNo, Seshu, SeshuKana, Yagou FROM EchoBeliever WHERE GyoujiID = 2 ORDER BY ID"))
             Assert.Equal("4|3|釈正信|2020-01-15 00:00:00|201,5|3|釈妙華||202,6|4|釈浄水|2019-06-01 00:00:00|203",
                          DataFolder.Rows("SELECT ID, BelieverID, Kaimyou, DeathDate || '', OldID FROM EchoList WHERE GyoujiID = 2 ORDER BY ID"))
-            Assert.Equal("2026-03-20 00:00:00", DataFolder.Rows("SELECT DISTINCT JisshiDate2 || '' FROM EchoList WHERE GyoujiID = 2"))
+            Assert.Equal(Today.ToString("yyyy-MM-dd 00:00:00"), DataFolder.Rows("SELECT DISTINCT JisshiDate2 || '' FROM EchoList WHERE GyoujiID = 2"))
         End Using
     End Sub
 End Class

@@ -103,11 +103,10 @@ Public Class ExportTests
     <Fact>
     Public Sub PrintFileShowsThePickedReportAndClosesOnCancel()
         Using folder As New DataFolder(), d As New Dialogs()
-            Dim report As String = IO.Path.Combine(folder.Path, "C:\BriteVan\Reports\回向簿.rpt")
-            d.Add(report)
+            d.Add("回向簿.rpt")
             Dim f As New BriteVan.frmPrintFile
             f.Show()
-            Assert.Equal("レポート: " & report, f.CrystalReportViewer1.Text)
+            Assert.Equal("レポート: " & IO.Path.Combine("c:\BriteVan\reports\", "回向簿.rpt"), f.CrystalReportViewer1.Text)
             d.Add(DialogResult.Cancel)
             f = New BriteVan.frmPrintFile
             f.Show()
@@ -120,8 +119,7 @@ Public Class ExportTests
         Using folder As New DataFolder(), d As New Dialogs()
             Temple.Start()
             Dim menu As BriteVan.Menu = Temple.OpenMenu()
-            Dim report As String = IO.Path.Combine(folder.Path, "C:\BriteVan\Reports\回向簿.rpt")
-            d.Add(report, New Action(Of Form)(AddressOf CloseForm))
+            d.Add("回向簿.rpt", New Action(Of Form)(AddressOf CloseForm))
             menu.btnPrint.PerformClick()
             Dim ids As Func(Of String) = Function()
                                              Dim list As New DataSet
@@ -138,7 +136,7 @@ Public Class ExportTests
                       sort.btnSort.PerformClick()
                   End Sub)
             menu.btnSort.PerformClick()
-            d.Add(report, New Action(Of Form)(AddressOf CloseForm))
+            d.Add("回向簿.rpt", New Action(Of Form)(AddressOf CloseForm))
             menu.btnPrint.PerformClick()
             Assert.Equal("3,1,2", ids())
             Dim believers As New DataSet

@@ -36,12 +36,25 @@ Public Class Menu
     End Sub
 
     ''' <summary>
-    ''' 選択した行事を各画面が読む共通変数に設定する。行事が未選択の間は行事の画面を開けない。
+    ''' 選択した行事を各画面が読む共通変数に設定する。行事が未選択の間は共通変数を空にし、行事の画面を開けない。
     ''' </summary>
     Private Sub GyoujiSelect()
         Dim row As DataRowView = TryCast(Me.lstGyouji.SelectedItem, DataRowView)
         Me.grpGyouji.Enabled = row IsNot Nothing
         If row Is Nothing Then
+            ID = 0
+            GyoujiID = ""
+            GyoujiName = ""
+            Touba1 = ""
+            Touba2 = ""
+            Touba3 = ""
+            Touba4 = ""
+            KoumokuName1 = ""
+            KoumokuName2 = ""
+            JisshiDate1 = ""
+            JisshiDate2 = ""
+            JisshiDate3 = ""
+            PrintfromTukiHi = ""
             Exit Sub
         End If
         ID = CLng(row("ID"))
