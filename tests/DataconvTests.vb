@@ -6,7 +6,7 @@ Imports Xunit
 Public Class DataconvTests
 
     Private Shared Sub MakeRows()
-        For Each row As Object() In {New Object() {1, "釈一郎", 10}, New Object() {2, "釈花子", 20}, New Object() {3, "釈次郎", 0}, New Object() {4, "釈三郎", 10}}
+        For Each row As Object() In {New Object() {1, "釈一郎", 10}, New Object() {2, "釈花子", 20}, New Object() {3, "釈次郎", 0}, New Object() {4, "釈三郎", 10}, New Object() {5, DBNull.Value, 10}, New Object() {6, "釈一郎", DBNull.Value}}
             DataFolder.Exec(DataFolder.Echo, "INSERT INTO EchoList (ID, GyoujiID, Kaimyou, HouseNo) VALUES (?, 1, ?, ?)", row)
         Next
         DataFolder.Exec(DataFolder.Jalribex, "INSERT INTO Old (ID, HouseNo, BuddhistName, DeathDate, Zokugara, DeathAge, BelieverName, BelieverNameKana, Sex, JapanYear, Seireki, Tuki, Hi) " &
@@ -29,6 +29,8 @@ Public Class DataconvTests
             Assert.Equal({"母", "0", "鈴木花子", "0", "102"}, {"Zokugara", "DeathAge", "BelieverName", "Seireki", "OldID"}.Select(Function(c) t.Rows(1)(c).ToString()))
             Assert.True(IsDBNull(t.Rows(2)("OldID")))
             Assert.True(IsDBNull(t.Rows(3)("OldID")))
+            ' Entries with no Buddhist name or house number are skipped, not fatal.
+            Assert.True(IsDBNull(t.Rows(4)("OldID")) And IsDBNull(t.Rows(5)("OldID")))
         End Using
     End Sub
 

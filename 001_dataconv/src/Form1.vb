@@ -75,9 +75,9 @@ Partial Public Class Form1
             Sex = ""
             JapanYear = ""
             OldID = 0
-            ID = DV(i).Item("ID")
-            Kaimyou = DV(i).Item("Kaimyou")
-            HouseNo = DV(i).Item("HouseNo")
+            ID = IIf(DV(i).Item("ID").ToString = "", 0, DV(i).Item("ID"))
+            Kaimyou = DV(i).Item("Kaimyou").ToString
+            HouseNo = IIf(DV(i).Item("HouseNo").ToString = "", 0, DV(i).Item("HouseNo"))
 
             ' Entries without an ID, a Buddhist name or a house number are skipped and do not move
             ' the progress bar.
