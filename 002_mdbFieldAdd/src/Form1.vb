@@ -283,15 +283,19 @@ Public Class Form1
                     End If
                 End Try
             Catch ex As Exception
+                MessageBox.Show(ex.Message, "データチェック", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Exit Function
             Finally
-                DBcon.Close()
-                DBcon.Dispose()
+                If Not (DBcon Is Nothing) Then
+                    DBcon.Close()
+                    DBcon.Dispose()
+                End If
             End Try
 
             ' This clears the zero-length restriction on text fields before the updates below
             ' write '' into them.
             Try
-                db = dbE.OpenDatabase("C:\BriteVan\BriteVan.mdb")
+                db = dbE.OpenDatabase(Ini_InitialValues("EchoFileName").ToString)
 
                 td = db.TableDefs.Item("EchoList")
 
@@ -365,9 +369,9 @@ Public Class Form1
 
                 strSql1 = "C:\BriteVan\BriteVan"
 
-                ' hh is the 12-hour clock, so 14:05 gives 0205 as the last four digits of the
+                ' HH is the 24-hour clock, so 14:05 gives 1405 as the last four digits of the
                 ' name.
-                FileCopy(strWrite, strSql1 & Format(Date.Now, "yyyyMMddhhmm") & ".mdb")
+                FileCopy(strWrite, strSql1 & Format(Date.Now, "yyyyMMddHHmm") & ".mdb")
             Catch ex As Exception
                 ' If the backup copy fails, everything after it is skipped: the deletion, the
                 ' finish message and the launch of dataconv.exe. Entries are deleted only once a
@@ -406,7 +410,7 @@ Public Class Form1
         End If
 
         ' This runs even if the user answers No, but not when the function left early because the
-        ' backup failed.
+        ' database could not be opened or the backup failed.
         Shell("C:\BriteVan\dataconv.exe", AppWinStyle.NormalFocus)
     End Function
 
