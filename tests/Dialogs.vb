@@ -50,6 +50,8 @@ Public Class Dialogs
     Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs) Handles timer.Tick
         Dim forms As New List(Of Form)(Application.OpenForms.Cast(Of Form)())
         forms.Reverse()
+        ' A dialog hidden and shown again (Mono reuses a file dialog's form) is a new one.
+        seen.RemoveWhere(Function(x) Not x.Visible)
         For Each f As Form In forms
             If seen.Contains(f) OrElse Not f.Visible Then Continue For
             Select Case f.GetType().Name

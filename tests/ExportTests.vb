@@ -19,6 +19,12 @@ Public Class ExportTests
             f.lblFormID.Text = "1"
             f.Show()
             f.CheckedListBox1.SetItemChecked(5, False)
+            ' The unchecked item moved up and back down stays unchecked, and so does no other.
+            f.CheckedListBox1.SelectedIndex = 5
+            f.Button3.PerformClick()
+            Assert.Equal({False, True}, {f.CheckedListBox1.GetItemChecked(4), f.CheckedListBox1.GetItemChecked(5)})
+            f.Button4.PerformClick()
+            Assert.Equal({True, False}, {f.CheckedListBox1.GetItemChecked(4), f.CheckedListBox1.GetItemChecked(5)})
             f.CheckedListBox1.SelectedIndex = 3
             f.Button3.PerformClick()
             f.CheckedListBox1.SelectedIndex = 0
@@ -162,15 +168,20 @@ Public Class ExportTests
     Public Sub CardProgramExportsWriteOneItemPerHeadOwnerAndEntry()
         Using folder As New DataFolder(), d As New Dialogs()
             Temple.Start()
+            ' A second household row of house 10 with another head gives that head's own item.
+            DataFolder.Exec(DataFolder.Echo, "INSERT INTO EchoBeliever (ID, GyoujiID, HouseNo, Setainushi, PostalCode, Hyoujijun) VALUES (3, 1, 10, '山田　次郎', '100-0004', 3)")
             Dim menu As BriteVan.Menu = Temple.OpenMenu()
             d.Add(DialogResult.OK, DialogResult.OK, DialogResult.OK)
             menu.btnMameHouseHold.PerformClick()
-            Assert.Equal({"山田　太郎|100-0002|", "鈴木　一郎|100-0003|"}, CardItems())
+            Assert.Equal({"山田　太郎|100-0002|", "山田　次郎|100-0004|", "鈴木　一郎|100-0003|"}, CardItems())
             menu.btnMameOwner.PerformClick()
             Assert.Equal({"山田　太郎|100-0002|", "鈴木　花子|100-0003|"}, CardItems())
             menu.btnMameStrip.PerformClick()
             Assert.Equal({"山田　太郎|100-0002|令和2年三月五日|八十歳", "山田　太郎|100-0002||不明", "鈴木　一郎|100-0003|令和3年七月一日|"}, CardItems())
             Assert.Equal(3, d.Messages.Count)
+            ' Without the list file both deduplicating exports end before writing.
+            IO.File.Delete("C:\BriteVan\bin\Reports\PrintEchoList.xml")
+            Assert.True(BriteVan.MameManager.OutPutObject_HouseHold() And BriteVan.MameManager.OutPutObject_Owner())
             Assert.All(d.Messages, Sub(m) Assert.Equal("年賀状ソフトを起動して、[他データ形式の読込]で[C:\年賀状データ]フォルダの『jalribex.xml』を開いてください。", m))
         End Using
     End Sub

@@ -17,8 +17,10 @@ Module Host
                 Case "mdbFieldAdd"
                     mdbFieldAdd.Form1.Main()
                 Case "restore"
+                    ' Clicked again when the screen stays after the first restore.
                     Dim f As New BriteVan.frmFukugen
                     f.Show()
+                    f.Button1.PerformClick()
                     f.Button1.PerformClick()
             End Select
         End Using

@@ -55,6 +55,14 @@ Public Class SettingsTests
             Assert.Equal({"登録しますか？"}, d.Messages)
         End Using
         Assert.Equal("組", Ini("Moji2"))
+
+        ' Without the registry key the first save makes it.
+        Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\BriteVan")
+        f = OpenUserSettings()
+        Assert.Equal("施主", f.txtSeshu.Text)
+        f.txtSeshu.Text = "願主"
+        f.btnEdit.PerformClick()
+        Assert.Equal("願主", Registry.LocalMachine.OpenSubKey("SOFTWARE\BriteVan").GetValue("Seshu"))
     End Sub
 
     <Fact>
@@ -81,11 +89,11 @@ Public Class SettingsTests
 
     ''' <summary>Each key with its default, as KEY=DEFAULT, for both programs' InitialValues.</summary>
     Private Shared ReadOnly BriteVanKeys As String() = {"Moji1=整理番号", "Moji2=地区名", "BelBochi=墓地名", "SortSaveEcho=EchoList.ID, EchoList.ID, EchoList.ID",
-                                                        "EchoFileName=c:\BriteVan\BriteVan.mdb", "CSVFileName=c:\BriteVan\csv.mdb", "DataDir=c:\BriteVan"}
+                                                        "EchoFileName=c:\BriteVan\BriteVan.mdb", "AtenaFileName=c:\BriteVan\Atena.mdb", "CSVFileName=c:\BriteVan\csv.mdb", "DataDir=c:\BriteVan"}
     Private Shared ReadOnly BriteVanJalribexKeys As String() = {"AppName=", "CultName=", "TeraName=", "Yobina=", "JalribexFileName=c:\jalribex2004\jalribex2004.mdb",
                                                                 "GenzaiFileName=c:\jalribex2004\Genzai2004.mdb", "RDate=", "RKingaku1=", "RKingaku2=", "RName=", "RUchiwake1=",
                                                                 "RUchiwake2=", "RUchiwake3=", "RUchiwake4=", "RUchiwake5=", "RUchiwake6=", "RYakushoku=", "KyounenName=享年",
-                                                                "MeinichiName=命日", "CSVFileName=c:\jalribex2004\csv.mdb", "DataDir=c:\jalribex2004"}
+                                                                "MeinichiName=命日", "AtenaFileName=c:\BriteVan\Atena.mdb", "CSVFileName=c:\jalribex2004\csv.mdb", "DataDir=c:\jalribex2004"}
     Private Shared ReadOnly MdbFieldAddKeys As String() = {"Moji1=整理番号", "Moji2=地区名", "SortSaveEcho=EchoList.ID, EchoList.ID, EchoList.ID", "EchoFileName=c:\BriteVan\BriteVan.mdb",
                                                            "AtenaFileName=c:\BriteVan\Atena.mdb", "CSVFileName=c:\BriteVan\csv.mdb", "DataDir=c:\BriteVan"}
     Private Shared ReadOnly MdbFieldAddJalribexKeys As String() = {"AppName=", "TeraName=", "JalribexFileName=c:\jalribex2004\jalribex2004.mdb", "HoudicFileName=c:\jalribex2004\houdic2004.mdb",

@@ -58,6 +58,12 @@ Public Class InitialValues
                    CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
                 lRetStr = lpReturnedString.ToString
                 Ini_InitialValues = lRetStr
+            Case "AtenaFileName"
+                lpKeyName = "AtenaFileName"
+                lResultLength = GetPrivateProfileString("Startup", lpKeyName, "c:\BriteVan\Atena.mdb", lpReturnedString, _
+                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                lRetStr = lpReturnedString.ToString
+                Ini_InitialValues = lRetStr
             Case "CSVFileName"
                 lpKeyName = "CSVFileName"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "c:\BriteVan\csv.mdb", lpReturnedString, _

@@ -172,6 +172,8 @@ Class MameManager
         ' House numbers come from PrintEchoList.xml, while the written details come from
         ' PrintEchoBeliever.xml. A number with no matching row there writes nothing.
         DupTable = ExcludeDuplicateData_HouseNo()
+        ' Nothing when PrintEchoList.xml can't be read: the function returns as above.
+        If DupTable Is Nothing Then Return True
         '書き込み開始
         If Not System.IO.Directory.Exists("C:\年賀状データ") Then
             'なければフォルダ作成
@@ -224,10 +226,11 @@ Class MameManager
                         ' written. For example, if house 12 is followed by house 13 with the same
                         ' head name, house 13 is skipped.
                         If Not Family = Trim(iView.Row("Setainushi").ToString) Then
-                            ' The writer takes the view's first row, not iView. Several rows with
-                            ' different heads in one house give several items, each with row 0's
-                            ' data.
-                            InitWriteContactXml_Household_Head_Infomation_Export(xmlWriter, dView)
+                            ' The writer reads the first row of the view it is given and disposes
+                            ' that view, so it is given a new view of iView's row alone: each
+                            ' head's item carries that head's own row.
+                            InitWriteContactXml_Household_Head_Infomation_Export(xmlWriter, New DataView( _
+                                nDSet.Tables("EchoBeliever"), "ID=" & iView.Row("ID").ToString, "", DataViewRowState.CurrentRows))
                             Family = Trim(iView.Row("Setainushi").ToString)
                         End If
                     End If
@@ -240,6 +243,7 @@ Class MameManager
         Catch ex
             ' A Return inside Catch still runs Finally, so the writer is closed and a partly
             ' written jalribex.xml stays on disk.
+            MessageBox.Show(ex.Message, "筆まめへデータ書出し", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return True
         Finally
             xmlWriter.Close()
@@ -273,13 +277,13 @@ Class MameManager
     End Function
 
     ''' <summary>
-    ''' Writes one ContactXMLItem for a household head from the view's first row. It returns True on
-    ''' an exception and Nothing otherwise.
+    ''' Writes one ContactXMLItem for a household head from the view's first row. An exception goes
+    ''' on to the caller, whose Catch reports it.
     ''' </summary>
     Public Shared Function InitWriteContactXml_Household_Head_Infomation_Export(ByVal xmlWriter As System.Xml.XmlTextWriter, ByVal dView As DataView) As Object
         Try
             ' Every field below reads dView.Item(0), so the view must hold at least one row. An
-            ' empty view throws and the function returns True.
+            ' empty view throws.
             xmlWriter.WriteStartElement("ContactXMLItem")
 
             xmlWriter.WriteStartElement("PersonName")
@@ -572,9 +576,9 @@ Class MameManager
             xmlWriter.WriteEndElement() '</ContactXMLItem>
             xmlWriter.Formatting = Xml.Formatting.Indented
         Catch ex As Exception
-            Return True
+            Throw
         Finally
-            ' The view passed in is disposed here as well as in the caller.
+            ' The view passed in is disposed here. The caller builds a new view for each item.
             dView.Dispose()
         End Try
 
@@ -606,6 +610,7 @@ Class MameManager
         ' IDs come from PrintEchoList.xml and details from PrintEchoBeliever.xml. An ID with no
         ' match there is skipped by the count check below.
         DupTable = ExcludeDuplicateData_BelieverID()
+        If DupTable Is Nothing Then Return True
         '書き込み開始
         If Not System.IO.Directory.Exists("C:\年賀状データ") Then
             'なければフォルダ作成
@@ -655,6 +660,7 @@ Class MameManager
         Catch ex
             ' Finally still runs after this Return, so a partial jalribex.xml is closed and left on
             ' disk.
+            MessageBox.Show(ex.Message, "筆まめへデータ書出し", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return True
         Finally
             xmlWriter.Close()
@@ -686,8 +692,8 @@ Class MameManager
 
 
     ''' <summary>
-    ''' Writes one ContactXMLItem for a grave owner from the view's first row. It returns True on an
-    ''' exception and Nothing otherwise. The caller makes sure the view isn't empty.
+    ''' Writes one ContactXMLItem for a grave owner from the view's first row. An exception goes on
+    ''' to the caller, whose Catch reports it. The caller makes sure the view isn't empty.
     ''' </summary>
     Public Shared Function InitWriteContactXml_Writer_Infomation_Export(ByVal xmlWriter As System.Xml.XmlTextWriter, ByVal dView As DataView) As Object
         Try
@@ -966,7 +972,7 @@ Class MameManager
             xmlWriter.WriteEndElement() '</ContactXMLItem>
             xmlWriter.Formatting = Xml.Formatting.Indented
         Catch ex As Exception
-            Return True
+            Throw
         Finally
             ' The caller's view is disposed here too. The caller builds a new view for each ID.
             dView.Dispose()
@@ -1447,6 +1453,7 @@ Class MameManager
             xmlWriter.WriteEndDocument()
         Catch ex
             ' Finally still closes the writer after this Return, leaving a partial file in place.
+            MessageBox.Show(ex.Message, "筆まめへデータ書出し", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return True
         Finally
             xmlWriter.Close()

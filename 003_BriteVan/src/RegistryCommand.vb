@@ -42,7 +42,8 @@ Friend Class RegistryCommand
     Shared Function RegisterRegistryKey(ByVal Seshu As String)
         Dim objSeshu As RegistryKey
         Try
-            objSeshu = Registry.LocalMachine.OpenSubKey("SOFTWARE\BriteVan", False)
+            ' The key is made when it is missing, so the first save is written too.
+            objSeshu = Registry.LocalMachine.CreateSubKey("SOFTWARE\BriteVan")
             If (objSeshu Is Nothing) Then
             Else
                 ' Writing under HKEY_LOCAL_MACHINE needs administrator rights; a failure goes to

@@ -58,6 +58,13 @@ Public Class clsCreateEvent
     End Function
 
     ''' <summary>
+    ''' A number for the SQL text; a blank value, such as an unknown age, gives Null.
+    ''' </summary>
+    Private Shared Function SqlNumber(ByVal value As Object) As String
+        Return IIf(value.ToString = "", "Null", value.ToString)
+    End Function
+
+    ''' <summary>
     ''' 仮行事新規作成EchoBelieverに新しくデータを作成
     ''' </summary>
     Public Shared Function Create_A_Directive_Believer_Data(ByVal dView As DataView, ByVal MaxGyoujiID As String, ByVal MaxEchoBelieverID As String, _
@@ -91,20 +98,20 @@ Public Class clsCreateEvent
             "', '" & SqlText(Trim(dView.Item(0)("Address2").ToString)) & _
             "', '" & SqlText(Trim(dView.Item(0)("Telephone").ToString)) & _
             "', 0, " & False & ", " & False & _
-            ", 1, " & dView.Item(0)("SectionCD").ToString & _
+            ", 1, " & SqlNumber(dView.Item(0)("SectionCD")) & _
             ", '" & SqlText(Trim(dView.Item(0)("SectionName").ToString)) & _
-            "', 0, '" & SqlText(Trim(dView.Item(0)("Assortment").ToString)) & "', " & dView.Item(0)("AcreCD").ToString & _
+            "', 0, '" & SqlText(Trim(dView.Item(0)("Assortment").ToString)) & "', " & SqlNumber(dView.Item(0)("AcreCD")) & _
             ", '" & SqlText(Trim(dView.Item(0)("AcreName").ToString)) & "', '" & SqlText(Trim(dView.Item(0)("AcreLine").ToString)) & _
             "', '" & SqlText(Trim(dView.Item(0)("AcreNo").ToString)) & "', '" & SqlText(Trim(dView.Item(0).Item("FamilyNameKana").ToString & " " & dView.Item(0).Item("NameKana").ToString)) & _
             "', " & False & ", " & EchoBelieverID & _
             ", '" & SqlText(Trim(dView.Item(0)("Yagou").ToString)) & "', ''" & _
             ", 0);"
-            ' The result of the register call is passed back as the success flag.
+            ' The result of the register call is passed back: True when the insert failed.
             If CommandDataSet.RegisterSearchCreate(strInsert, strWhere, "EchoBeliever", "") = True Then
-                '登録成功
+                '登録失敗
                 Return True
             Else
-                '登録失敗
+                '登録成功
                 Return False
             End If
         Catch ex As Exception
@@ -157,14 +164,14 @@ Public Class clsCreateEvent
                       ", '', '', 0, " & False & _
                       ", 0, " & EchoBelieverID & _
                       ", '" & SqlText(Trim(drView.Row("Zokugara").ToString)) & _
-                      "', " & drView.Row("DeathAge").ToString & _
+                      "', " & SqlNumber(drView.Row("DeathAge")) & _
                       ", '" & SqlText(Trim(drView.Row("BelieverName").ToString)) & _
                       "', '" & SqlText(Trim(drView.Row("BelieverNameKana").ToString)) & _
                       "', '" & SqlText(Trim(drView.Row("Sex").ToString)) & _
                       "', '" & SqlText(Trim(drView.Row("JapanYear").ToString)) & _
-                      "', " & drView.Row("Seireki").ToString & _
-                      ", " & drView.Row("Tuki").ToString & _
-                      ", " & drView.Row("Hi").ToString & _
+                      "', " & SqlNumber(drView.Row("Seireki")) & _
+                      ", " & SqlNumber(drView.Row("Tuki")) & _
+                      ", " & SqlNumber(drView.Row("Hi")) & _
                       ", '" & SqlText(Trim(dView_Believer.Item(0)("FamilyNameKana").ToString & " " & dView_Believer.Item(0)("NameKana").ToString)) & _
                       "', " & drView.Row("ID").ToString & _
                       ");"
@@ -200,23 +207,23 @@ Public Class clsCreateEvent
                       ", 0, " & EchoBelieverID & _
                       ", #" & drView.Row("DeathDate").ToString & _
                       "#, '" & SqlText(Trim(drView.Row("Zokugara").ToString)) & _
-                      "', " & drView.Row("DeathAge").ToString & _
+                      "', " & SqlNumber(drView.Row("DeathAge")) & _
                       ", '" & SqlText(Trim(drView.Row("BelieverName").ToString)) & _
                       "', '" & SqlText(Trim(drView.Row("BelieverNameKana").ToString)) & _
                       "', '" & SqlText(Trim(drView.Row("Sex").ToString)) & _
                       "', '" & SqlText(Trim(drView.Row("JapanYear").ToString)) & _
-                      "', " & drView.Row("Seireki").ToString & _
-                      ", " & drView.Row("Tuki").ToString & _
-                      ", " & drView.Row("Hi").ToString & _
+                      "', " & SqlNumber(drView.Row("Seireki")) & _
+                      ", " & SqlNumber(drView.Row("Tuki")) & _
+                      ", " & SqlNumber(drView.Row("Hi")) & _
                       ", '" & SqlText(Trim(dView_Believer.Item(0)("FamilyNameKana").ToString & " " & dView_Believer.Item(0)("NameKana").ToString)) & _
                       "', " & drView.Row("ID").ToString & _
                       ");"
             End If
             If CommandDataSet.RegisterSearchCreate(strInsert, strWhere, "EchoList", "") = True Then
-                '登録成功
+                '登録失敗
                 Return True
             Else
-                '登録失敗
+                '登録成功
                 Return False
             End If
         Catch ex As Exception

@@ -262,8 +262,8 @@ Public Class frmCSV
                                         Else
                                             ' Other columns are trimmed before the single-space
                                             ' padding, so stored leading or trailing spaces never
-                                            ' reach the file.
-                                            sw.Write("" & Chr(34) & " " & Trim(mydataSet.Tables("EchoList").DefaultView(hyouji).Item(Me.CheckedListBox1.Items(numOpen).ToString).ToString) & " " _
+                                            ' reach the file. A double quote in the text is doubled.
+                                            sw.Write("" & Chr(34) & " " & Replace(Trim(mydataSet.Tables("EchoList").DefaultView(hyouji).Item(Me.CheckedListBox1.Items(numOpen).ToString).ToString), Chr(34), Chr(34) & Chr(34)) & " " _
                                                         & Chr(34) & "")
                                         End If
                                         sw.Write(",")
@@ -277,6 +277,7 @@ Public Class frmCSV
                     sw.Close()
                     Cursor.Current = Cursors.Default
                     MessageBox.Show(exc.Message, "データベース接続", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Exit Sub
                 End Try
 
                 sw.Close()
@@ -358,10 +359,11 @@ Public Class frmCSV
             '一つ上の項目を値のみ一つ下の項目にコピーする
             strTemp = CheckedListBox1.Items(intTarget).ToString()
             Dim tempChecked As Boolean = CheckedListBox1.GetItemChecked(intTarget)
+            Dim targetChecked As Boolean = CheckedListBox1.GetItemChecked(intTarget + 1)
             ' 選択されている項目の前に挿入する 
             CheckedListBox1.Items.Insert(intTarget, strTarget)
             '値のコピー
-            CheckedListBox1.SetItemChecked(intTarget, True)
+            CheckedListBox1.SetItemChecked(intTarget, targetChecked)
             '一つ下の項目に一つした項目の値のみをコピーすることによって順序の入れ替えは成功しているが、
             '下へ位置している項目のチェックボックスはコピーができておらず、残ってしまっているので手動で挿入する必要がある
 
@@ -379,7 +381,7 @@ Public Class frmCSV
 
             ' Mono keeps an item's check by its text, so removing the copies above also cleared the
             ' checks of the two items moved: they are set again as the move leaves them.
-            CheckedListBox1.SetItemChecked(intTarget, True)
+            CheckedListBox1.SetItemChecked(intTarget, targetChecked)
             CheckedListBox1.SetItemChecked(intTarget + 1, tempChecked)
 
             ' 移動した選択中アイテムを選択状態にする 
@@ -403,16 +405,18 @@ Public Class frmCSV
         Dim strTarget As String '選択されている項目をコントロールのフィールド宣言で宣言した変数にコピーする
         strTarget = CheckedListBox1.SelectedItem.ToString()
         strTemp = CheckedListBox1.Items(intTarget).ToString() '一つ下の項目を一つ上の項目にコピーする
+        Dim targetChecked As Boolean = CheckedListBox1.GetItemChecked(intTarget - 1)
+        Dim tempChecked As Boolean = CheckedListBox1.GetItemChecked(intTarget)
 
         ' 選択されている項目の後に挿入する 
         CheckedListBox1.Items.Insert(intTarget, strTarget)
-        ' Both items end up checked after a move down, because the original entries are the ones
-        ' removed.
-        CheckedListBox1.SetItemChecked(intTarget, True)
+        ' The copies take the checks of the items they stand for, because the original entries
+        ' are the ones removed.
+        CheckedListBox1.SetItemChecked(intTarget, targetChecked)
 
         ' 選択されている項目の前に挿入する 
         CheckedListBox1.Items.Insert(intTarget - 1, strTemp)
-        CheckedListBox1.SetItemChecked(intTarget - 1, True)
+        CheckedListBox1.SetItemChecked(intTarget - 1, tempChecked)
 
         ' 古いアイテムは削除する(明示的に) 
         CheckedListBox1.Items.RemoveAt(intTarget)
@@ -421,8 +425,8 @@ Public Class frmCSV
         CheckedListBox1.Items.RemoveAt(intTarget + 1)
 
         ' As in Button3_Click, the checks Mono cleared with the removals are set again.
-        CheckedListBox1.SetItemChecked(intTarget - 1, True)
-        CheckedListBox1.SetItemChecked(intTarget, True)
+        CheckedListBox1.SetItemChecked(intTarget - 1, tempChecked)
+        CheckedListBox1.SetItemChecked(intTarget, targetChecked)
 
         ' 移動した選択中アイテムを選択状態にする 
         CheckedListBox1.SetSelected(intTarget, True)

@@ -146,8 +146,9 @@ Public Class frmCreateEventFromPastBook
                     ' that has believer rows. With a base of 100, the third such household gets
                     ' 102. A household with no believer rows keeps ID 0.
                     lngBelieverID = Long.Parse(strNewPastBookNo) + lngMaxDispNo
-                    clsCreateEvent.Create_A_Directive_Believer_Data _
-                        (dv2, strNewEventNo, strNewPastBookNo, lngBelieverID, lngMaxDispNo)
+                    ' True means the insert failed and its message was shown: the copy stops.
+                    If clsCreateEvent.Create_A_Directive_Believer_Data _
+                        (dv2, strNewEventNo, strNewPastBookNo, lngBelieverID, lngMaxDispNo) Then Return True
                     lngMaxDispNo = lngMaxDispNo + 1
                 End If
 
@@ -156,7 +157,7 @@ Public Class frmCreateEventFromPastBook
                 dv1 = New DataView(ds.Tables("Old"), "HouseNo=" & dr.Row("HouseNo").ToString, "", DataViewRowState.CurrentRows)
 
                 For Each dr2 As DataRowView In dv1
-                    clsCreateEvent.Create_A_Directive_List_Data(dr2, dv2, strNewEventNo, strNewEchoListNo, lngBelieverID, lngListDispNo)
+                    If clsCreateEvent.Create_A_Directive_List_Data(dr2, dv2, strNewEventNo, strNewEchoListNo, lngBelieverID, lngListDispNo) Then Return True
                     ' The list display order runs across all households and is never reset, so
                     ' list rows are numbered 0, 1, 2… in HouseNo order.
                     lngListDispNo = lngListDispNo + 1
@@ -182,8 +183,8 @@ Public Class frmCreateEventFromPastBook
             '新行事マスタにデータ登録
             lstrSelectText = "SELECT * FROM MasterGyouji"
             ' The event master row is written only after the whole copy has run. An empty display
-            ' order falls back to the new event ID. Any other text must parse as an integer, or
-            ' the exception is shown and True is returned.
+            ' order falls back to the new event ID. Any other text has been checked to parse as an
+            ' integer before the copy.
             lstrTableName = "INSERT INTO MasterGyouji(ID, EchoName, ToubaName1, ToubaName2, ToubaName3, ToubaName4" & _
                                 ", Bikou, Koumoku1, Koumoku2, DisplayOrderNo)" & _
                             " VALUES (" & strNewEventNo & _
@@ -237,6 +238,14 @@ Public Class frmCreateEventFromPastBook
 
             MessageBox.Show("同じ行事名が存在します。行事名を変更して下さい。", "入力チェック", MessageBoxButtons.OK, MessageBoxIcon.Error)
             txtEchoName.Focus()
+            Exit Sub
+        End If
+
+        '表示順の入力チェック(登録時と同じ読み方)
+        Dim lngDisplayOrderNo As Long
+        If txtDisplayOrderNo.Text <> "" AndAlso Not Long.TryParse(txtDisplayOrderNo.Text, Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture, lngDisplayOrderNo) Then
+            MessageBox.Show("表示順は数値で入力して下さい。", "入力チェック", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            txtDisplayOrderNo.Focus()
             Exit Sub
         End If
 

@@ -83,7 +83,7 @@ Public Class frmEventAdd
                         "FROM EchoBeliever WHERE (((EchoBeliever.ID)=" & strGyoujiID & "));"
                         '回向者を登録
                         If CommandDataSet.RegisterSearchCreate(InsInsertText, InsSelText, "EchoBeliever", "") Then
-                            Return isError
+                            Return True
                         End If
                     Catch err As Exception
                         MessageBox.Show(err.Message, "EchoBeliever_新規登録", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -122,7 +122,7 @@ Public Class frmEventAdd
                                     "FROM EchoList WHERE (((EchoList.ID)=" & dtstTokusou.Tables("EchoList").DefaultView.Item(p)("ID").ToString & "));"
                                     '特殊を登録
                                     If CommandDataSet.RegisterSearchCreate(InsInsertText, InsSelText, "EchoList", "") Then
-                                        Return isError
+                                        Return True
                                     End If
                                 Catch err As Exception
                                     MessageBox.Show(err.Message, "EchoList_新規登録", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -150,9 +150,9 @@ Public Class frmEventAdd
             InsSelText = "SELECT * FROM MasterGyouji"
             'EchoListの行事を登録
             InsInsertText = "INSERT INTO MasterGyouji(ID, EchoName, ToubaName1, ToubaName2, ToubaName3, ToubaName4, Bikou, Koumoku1, Koumoku2, DisplayOrderNo) " & _
-                       "VALUES (" & mCnt & ", '" & Replace(txtEchoName.Text, "'", "''") & "', '', '', '', '', '', '', '', " & IIf(txtDisplayOrderNo.Text = "", mCnt, txtDisplayOrderNo.Text) & ");"
+                       "VALUES (" & mCnt & ", '" & Replace(txtEchoName.Text, "'", "''") & "', '', '', '', '', '', '', '', " & If(txtDisplayOrderNo.Text = "", mCnt, CLng(txtDisplayOrderNo.Text).ToString) & ");"
             If CommandDataSet.RegisterSearchCreate(InsInsertText, InsSelText, "MasterGyouji", "") Then
-                Return isError
+                Return True
             End If
         Catch err As Exception
             MessageBox.Show(err.Message, "MasterGyouji_新規登録", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -175,7 +175,8 @@ Public Class frmEventAdd
             Exit Sub
         End If
 
-        ' A blank display order is allowed here and is replaced later by the new event ID.
+        ' A blank display order is allowed here and is replaced later by the new event ID. Text
+        ' such as "1,000" passes IsNumeric and is stored as the number it reads as.
         If txtDisplayOrderNo.Text <> "" AndAlso Not IsNumeric(txtDisplayOrderNo.Text) Then
             MessageBox.Show("表示順は数値で入力して下さい。", "入力チェック", MessageBoxButtons.OK, MessageBoxIcon.Error)
             txtDisplayOrderNo.Focus()

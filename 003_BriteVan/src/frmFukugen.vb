@@ -78,13 +78,14 @@ Public Class frmFukugen
 
 
             'srcfileに選択されたファイルがセットされる 
-            OpenFileDialog1.ShowDialog()
+            If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then OpenFileDialog1.FileName = ""
 
             'オブジェクトの破棄 
             OpenFileDialog1.Dispose()
 
 
-            ' Cancelling the dialog leaves FileName empty, so nothing is copied or extracted.
+            ' Cancelling the dialog empties FileName, also after an earlier choice, so nothing is
+            ' copied or extracted.
             If OpenFileDialog1.FileName = "" Then
                 Exit Sub
             End If
@@ -115,7 +116,8 @@ Public Class frmFukugen
             End Try
 
             If UnlhaGetRunning() Then
-                Throw New ApplicationException("DLLが動作中")
+                MessageBox.Show("DLLが動作中", "バックアップ", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
             End If
 
             destDir = InitialValues.Ini_InitialValues("DataDir").ToString & "\"
@@ -124,7 +126,8 @@ Public Class frmFukugen
             arcArg = "e -c -m """ & MainPath & "\backup.lzh"" """ & destDir & """"
 
 
-            ret = Unlha(0, arcArg, bkno, 5000)
+            ' No output buffer is given, so its size is 0.
+            ret = Unlha(0, arcArg, bkno, 0)
 
             Me.Cursor = Cursors.Default
 
@@ -135,6 +138,7 @@ Public Class frmFukugen
             Else
 
                 MessageBox.Show("復元に失敗しました。", "バックアップ", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
 
             End If
 

@@ -237,28 +237,28 @@ Public Class frmGyoujiEdit
     End Function
 
 
-    Private Sub RegisterGyouji()
+    Private Function RegisterGyouji() As Boolean
         '日付チェック
         If txtDate1.Text <> "" Then
             ' A non-empty date must pass IsDate here so that the CDate calls below cannot throw.
             ' An empty box is allowed and is saved as DBNull.
             If Not IsDate(txtDate1.Text) Then
                 MessageBox.Show(ERRORMSG.InitErrorMsg(1), "エラーチェック", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                ' Returning here saves nothing, but the callers carry on: btnRegister still closes
-                ' the form and btnNextRegister still clears it.
-                Exit Sub
+                ' Returning here saves nothing, and the result False keeps the callers from
+                ' closing or clearing the form.
+                Exit Function
             End If
         End If
         If txtDate2.Text <> "" Then
             If Not IsDate(txtDate2.Text) Then
                 MessageBox.Show(ERRORMSG.InitErrorMsg(1), "エラーチェック", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                Exit Sub
+                Exit Function
             End If
         End If
         If txtDate3.Text <> "" Then
             If Not IsDate(txtDate3.Text) Then
                 MessageBox.Show(ERRORMSG.InitErrorMsg(1), "エラーチェック", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                Exit Sub
+                Exit Function
             End If
         End If
         Dim SQL As String
@@ -411,18 +411,18 @@ Public Class frmGyoujiEdit
                 rs.Item("Bikou") = Me.txtBikou.Text
                 rs.Item("Koumoku1") = Me.txtKoumoku1.Text
                 rs.Item("Koumoku2") = Me.txtKoumoku2.Text
-                ' Unlike the insert branch, this has no fallback to the ID when the box is empty.
-                ' The text goes to the column as typed.
-                rs.Item("DisplayOrderNo") = Me.txtDisplayOrderNo.Text
+                ' As in the insert branch, an empty display order takes the ID.
+                rs.Item("DisplayOrderNo") = IIf(Me.txtDisplayOrderNo.Text = "", lblID.Text, Me.txtDisplayOrderNo.Text)
                 ' The WHERE (ID = ?) parameter reads this row's current ID value, so the update is
                 ' keyed to the number shown in lblID.
                 rs.Item("ID") = Me.lblID.Text
             End If
             'データセットよりデータベース更新
             MyOleDbAdapter.Update(ds, "MasterGyouji")
+            RegisterGyouji = True
         Catch ex As Exception
-            ' Any failure, including a conversion error, is only shown here. The caller is not
-            ' told and continues as if the save ran.
+            ' Any failure, including a conversion error, is shown here, and the result stays
+            ' False.
             MessageBox.Show(ex.Message, "更新", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Finally
             ' The connection is closed after both success and failure, so the next Fill starts
@@ -431,7 +431,7 @@ Public Class frmGyoujiEdit
                 EOleDbconnection.Close()
             End If
         End Try
-    End Sub
+    End Function
 
     '実施日１選択カレンダー表示
     Private Sub btnDate1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDate1.Click
@@ -498,9 +498,10 @@ Public Class frmGyoujiEdit
     ''登録して終了
     Private Sub btnRegister_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRegister.Click
         If EditLineFlg = False Then
-            ' Answering No skips the save, but the form still closes below.
+            ' Answering No skips the save, but the form still closes below. A failed save keeps
+            ' the form open with the input.
             If MessageBox.Show("登録しますか？", "保存の確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-                Call RegisterGyouji()
+                If Not RegisterGyouji() Then Exit Sub
             End If
         End If
 
@@ -515,14 +516,16 @@ Public Class frmGyoujiEdit
     ''登録して次を入力
     Private Sub btnNextRegister_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnNextRegister.Click
         If EditLineFlg = False Then
-            ' Answering No skips the save but still clears the form for the next entry.
+            ' Answering No skips the save but still clears the form for the next entry. A failed
+            ' save keeps the input.
             If MessageBox.Show("登録しますか？", "保存の確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-                Call RegisterGyouji()
+                If Not RegisterGyouji() Then Exit Sub
             End If
         End If
-        ' The form is cleared whether or not the save ran. The new ID is read again from the
-        ' table, so it reflects a row just inserted.
+        ' The form is cleared for a new entry, also when it was opened to edit one. The new ID is
+        ' read again from the table, so it reflects a row just inserted.
         Call FormInit()
+        KB = False
 
         CalenderFlg = 0
     End Sub

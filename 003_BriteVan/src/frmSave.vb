@@ -46,8 +46,13 @@ Public Class frmSave
         ' it.
         If System.IO.File.Exists(System.Environment.GetFolderPath(System.Environment.SpecialFolder.System) _
                     .ToString() + "\UNLHA32.DLL") = False Then
-            System.IO.File.Copy(MainPath & "\UNLHA32.DLL", System.Environment.GetFolderPath(System.Environment.SpecialFolder.System) _
-                    .ToString() + "\UNLHA32.DLL", True)
+            ' Without administrator rights the copy is refused; the DLL then loads from beside the
+            ' program, and the backup's version probe reports it when it is missing.
+            Try
+                System.IO.File.Copy(MainPath & "\UNLHA32.DLL", System.Environment.GetFolderPath(System.Environment.SpecialFolder.System) _
+                        .ToString() + "\UNLHA32.DLL", True)
+            Catch ex As Exception
+            End Try
         End If
     End Sub
 
@@ -113,23 +118,24 @@ Public Class frmSave
                     Exit Sub
                 End Try
                 If UnlhaGetRunning() = True Then
-                    ' This exception lands in the outer Catch and shows only the generic failure
-                    ' message.
-                    Throw New ApplicationException("DLLが動作中")
+                    Me.Cursor = Cursors.Default
+                    MessageBox.Show("DLLが動作中", "バックアップ", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    Exit Sub
                 End If
                 '書庫へ書き込む
                 BackupFileName = MainPath & "\*.mdb"
                 retFullPath = System.Environment.GetFolderPath( _
                 System.Environment.SpecialFolder.MyDocuments)
-                cmdLine = "a " & AddQuotesToFN(foldername) & " " & BackupFileName & ""
+                cmdLine = "a " & AddQuotesToFN(foldername) & " " & AddQuotesToFN(BackupFileName) & ""
                 ' Both Unlha calls add to the same archive, so the .ini files join the .mdb files
-                ' already stored there; "a" is the LHA add command.
-                returnvalue = Unlha(0, cmdLine, outputText, 5000)
+                ' already stored there; "a" is the LHA add command. No output buffer is given, so
+                ' its size is 0.
+                returnvalue = Unlha(0, cmdLine, outputText, 0)
                 BackupFileName = MainPath & "\*.ini"
-                cmdLine = "a " & AddQuotesToFN(foldername) & " " & BackupFileName & ""
-                ' Only this second call's return value reaches the check below, so the message
-                ' reflects the .ini step alone.
-                returnvalue = Unlha(0, cmdLine, outputText, 5000)
+                cmdLine = "a " & AddQuotesToFN(foldername) & " " & AddQuotesToFN(BackupFileName) & ""
+                ' The .ini step runs only when the .mdb step succeeded, so a failure of either
+                ' reaches the check below.
+                If returnvalue = 0 Then returnvalue = Unlha(0, cmdLine, outputText, 0)
                 Dim baseFileName As String
                 baseFileName = sfd.FileName
                 Me.Cursor = Cursors.Default
