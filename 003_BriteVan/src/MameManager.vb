@@ -575,8 +575,6 @@ Class MameManager
             xmlWriter.WriteEndElement() '</Extension>
             xmlWriter.WriteEndElement() '</ContactXMLItem>
             xmlWriter.Formatting = Xml.Formatting.Indented
-        Catch ex As Exception
-            Throw
         Finally
             ' The view passed in is disposed here. The caller builds a new view for each item.
             dView.Dispose()
@@ -971,8 +969,6 @@ Class MameManager
             xmlWriter.WriteEndElement() '<Extension>
             xmlWriter.WriteEndElement() '</ContactXMLItem>
             xmlWriter.Formatting = Xml.Formatting.Indented
-        Catch ex As Exception
-            Throw
         Finally
             ' The caller's view is disposed here too. The caller builds a new view for each ID.
             dView.Dispose()
