@@ -16,7 +16,7 @@ Public Class InitialValues
 
         Dim lpReturnedString As System.Text.StringBuilder
         Dim lResultLength As UInteger
-        Dim lpApplicationName As String = MainPath & "\BriteVan.ini"
+        Dim lpFileName As String = MainPath & "\BriteVan.ini"
         Dim lRetStr As String = ""
         Dim lpKeyName As String
         Dim lRetint As Integer = 0
@@ -31,49 +31,49 @@ Public Class InitialValues
                 lpKeyName = "Moji1"
                 ' The third argument is returned when the key or the whole file is missing.
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "整理番号", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 Ini_InitialValues = lRetStr
             Case "Moji2"
                 lpKeyName = "Moji2"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "地区名", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 Ini_InitialValues = lRetStr
             Case "BelBochi"
                 lpKeyName = "BelBochi"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "墓地名", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 Ini_InitialValues = lRetStr
             Case "SortSaveEcho"
                 lpKeyName = "SortSaveEcho"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "EchoList.ID, EchoList.ID, EchoList.ID", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 Ini_InitialValues = lRetStr
             Case "EchoFileName"
                 lpKeyName = "EchoFileName"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "c:\BriteVan\BriteVan.mdb", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 Ini_InitialValues = lRetStr
             Case "AtenaFileName"
                 lpKeyName = "AtenaFileName"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "c:\BriteVan\Atena.mdb", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 Ini_InitialValues = lRetStr
             Case "CSVFileName"
                 lpKeyName = "CSVFileName"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "c:\BriteVan\csv.mdb", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 Ini_InitialValues = lRetStr
             Case "DataDir"
                 lpKeyName = "DataDir"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "c:\BriteVan", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 Ini_InitialValues = lRetStr
             Case Else
@@ -93,7 +93,7 @@ Public Class InitialValues
 
         Dim lpReturnedString As System.Text.StringBuilder
         Dim lResultLength As UInteger
-        Dim lpApplicationName As String = "C:\JALRIBEX2004\jalribex2004.ini"
+        Dim lpFileName As String = "C:\JALRIBEX2004\jalribex2004.ini"
         Dim lRetStr As String = ""
         Dim lpKeyName As String
         Dim lRetint As Integer = 0
@@ -106,103 +106,103 @@ Public Class InitialValues
                 lpKeyName = "AppName"
                 ' A Nothing default makes a missing key come back as an empty string.
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, Nothing, lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             Case "CultName"
                 lpKeyName = "CultName"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, Nothing, lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             Case "TeraName"
                 lpKeyName = "TeraName"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, Nothing, lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             Case "Yobina"
                 lpKeyName = "Yobina"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, Nothing, lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             Case "JalribexFileName"
                 lpKeyName = "JalribexFileName"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "c:\jalribex2004\jalribex2004.mdb", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             Case "GenzaiFileName"
                 lpKeyName = "GenzaiFileName"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "c:\jalribex2004\Genzai2004.mdb", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             Case "RDate"
                 lpKeyName = "RDate"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             Case "RKingaku1"
                 lpKeyName = "RKingaku1"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             Case "RKingaku2"
                 lpKeyName = "RKingaku2"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             Case "RName"
                 lpKeyName = "RName"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             Case "RUchiwake1"
                 lpKeyName = "RUchiwake1"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             Case "RUchiwake2"
                 lpKeyName = "RUchiwake2"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             Case "RUchiwake3"
                 lpKeyName = "RUchiwake3"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             Case "RUchiwake4"
                 lpKeyName = "RUchiwake4"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             Case "RUchiwake5"
                 lpKeyName = "RUchiwake5"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             Case "RUchiwake6"
                 lpKeyName = "RUchiwake6"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             Case "RYakushoku"
                 lpKeyName = "RYakushoku"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             Case "RChiku"
@@ -211,25 +211,25 @@ Public Class InitialValues
                 ' key. CBool accepts "True", "False" or numeric text; anything else stored here
                 ' throws InvalidCastException.
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, CType(True, String), lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lbReturn = CBool(lpReturnedString.ToString)
                 IniJalribex_InitialValues = lbReturn
             Case "KyounenName"
                 lpKeyName = "KyounenName"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "享年", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             Case "MeinichiName"
                 lpKeyName = "MeinichiName"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "命日", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             Case "AtenaFileName"
                 lpKeyName = "AtenaFileName"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "" & Ini_InitialValues("AtenaFileName").ToString & "", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             ' The same key name in Ini_InitialValues reads a different file with a different
@@ -237,13 +237,13 @@ Public Class InitialValues
             Case "CSVFileName"
                 lpKeyName = "CSVFileName"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "c:\jalribex2004\csv.mdb", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             Case "DataDir"
                 lpKeyName = "DataDir"
                 lResultLength = GetPrivateProfileString("Startup", lpKeyName, "c:\jalribex2004", lpReturnedString, _
-                   CType(lpReturnedString.Capacity, UInteger), lpApplicationName)
+                   lpReturnedString.Capacity, lpFileName)
                 lRetStr = lpReturnedString.ToString
                 IniJalribex_InitialValues = lRetStr
             ' These two paths are fixed in code and never read from the INI file.
