@@ -9,7 +9,7 @@ Public Class InitialValues
     ''' below leaves the result as Nothing, so a caller's ToString on it then throws.
     ''' </summary>
     Public Shared Function Ini_InitialValues(ByVal IniName As String) As Object 'IniName iniファイルのキーの名前
-        Dim IniFileText As Object = "C:\BriteVan\BriteVan.ini" 'iniファイルでは汎用性に欠ける為、プログラム上に設定する
+        Dim IniFileText As String = "C:\BriteVan\BriteVan.ini" 'iniファイルでは汎用性に欠ける為、プログラム上に設定する
         Dim iRc As UInteger
         Dim sbString As System.Text.StringBuilder
         Dim bUseDefault As Boolean
@@ -66,8 +66,7 @@ Public Class InitialValues
             ' Nothing is read here, and the function result stays Nothing.
             Case Else
                 sbString = Nothing
-                Dim uintKeyValue As UInteger = Nothing
-                iRc = uintKeyValue
+                iRc = Nothing
         End Select
 
 
@@ -79,7 +78,7 @@ Public Class InitialValues
     ''' keys and defaults.
     ''' </summary>
     Public Shared Function IniJalribex_InitialValues(ByVal IniName As String) As Object
-        Dim IniFileText As Object = "C:\JALRIBEX2004\jalribex2004.ini" 'iniファイルでは汎用性に欠ける為、プログラム上に設定する
+        Dim IniFileText As String = "C:\JALRIBEX2004\jalribex2004.ini" 'iniファイルでは汎用性に欠ける為、プログラム上に設定する
         Dim iRc As UInteger
         Dim sbString As System.Text.StringBuilder
         Dim bUseDefault As Boolean
@@ -194,8 +193,7 @@ Public Class InitialValues
             ' An unknown key reads nothing and returns Nothing.
             Case Else
                 sbString = Nothing
-                Dim uintKeyValue As UInteger = Nothing
-                iRc = uintKeyValue
+                iRc = Nothing
         End Select
 
     End Function
