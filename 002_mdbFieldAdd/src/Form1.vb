@@ -362,16 +362,16 @@ Public Class Form1
                                                   "SET DisplayOrderNo=ID " & _
                                                   "WHERE DisplayOrderNo Is Null;", "SELECT * FROM MasterGyouji", "MasterGyouji", "")
             Try
-                Dim strWrite As String
-                Dim strSql1 As String
+                Dim strEchoFileName As String
+                Dim strBackupName As String
 
-                strWrite = Ini_InitialValues("EchoFileName").ToString
+                strEchoFileName = Ini_InitialValues("EchoFileName").ToString
 
-                strSql1 = "C:\BriteVan\BriteVan"
+                strBackupName = "C:\BriteVan\BriteVan"
 
                 ' HH is the 24-hour clock, so 14:05 gives 1405 as the last four digits of the
                 ' name.
-                FileCopy(strWrite, strSql1 & Format(Date.Now, "yyyyMMddHHmm") & ".mdb")
+                FileCopy(strEchoFileName, strBackupName & Format(Date.Now, "yyyyMMddHHmm") & ".mdb")
             Catch ex As Exception
                 ' If the backup copy fails, everything after it is skipped: the deletion, the
                 ' finish message and the launch of dataconv.exe. Entries are deleted only once a
