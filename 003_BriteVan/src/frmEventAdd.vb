@@ -37,11 +37,11 @@ Public Class frmEventAdd
     Private Function RegisterEchoList() As Boolean
         Dim mCnt As String
         Dim isError As Boolean = False
-        Dim TokusouListCnt As String = ""
+        Dim EchoListCnt As String = ""
         Dim BelieverCnt As String = ""
         Dim InsSelText As String
         Dim InsInsertText As String
-        Dim strGyoujiID As String = ""
+        Dim strBelieverID As String = ""
         ProgressBar1.Visible = True
 
         ' The new event's ID is read once, before any copying. Every copied believer and entry,
@@ -49,7 +49,7 @@ Public Class frmEventAdd
         mCnt = FormInitMaxID("SELECT Max(ID) AS TotalCount FROM MasterGyouji;", "MasterGyouji", "")
         Try
             '回向者
-            TokusouListCnt = ""
+            EchoListCnt = ""
 
             ' lblCopyGyoujiID must hold the source event's ID before the copy runs. It is put into
             ' this query and the EchoList query unquoted, so it has to be numeric text.
@@ -70,9 +70,9 @@ Public Class frmEventAdd
                         ' A new believer ID is read again for each row, just before that row's
                         ' insert. Each ID depends on the rows already written in this loop.
                         BelieverCnt = FormInitMaxID("SELECT Max(ID) AS TotalCount FROM EchoBeliever;", "EchoBeliever", "")
-                        ' This is the source believer's row ID, although the name says otherwise.
-                        ' The EchoList query below uses it to find that believer's entries.
-                        strGyoujiID = dtstBeliever.Tables("EchoBeliever").DefaultView.Item(r)("ID").ToString
+                        ' The source believer's row ID. The EchoList query below uses it to find that
+                        ' believer's entries.
+                        strBelieverID = dtstBeliever.Tables("EchoBeliever").DefaultView.Item(r)("ID").ToString
                         InsSelText = "SELECT * FROM EchoBeliever"
                         InsInsertText = "INSERT INTO EchoBeliever (ID, GyoujiID, HouseNo, Setainushi, SetainushiKana, Seshu, PostalCode, Address1, Address2, Telephone, SeiriNo, " & _
                                 "Kubun1, Kubun2, MasterID, SectionCD, SectionName, Kingaku, Assortment, AcreCD, AcreName, AcreLine, AcreNo, SeshuKana, PostFG) " & _
@@ -80,7 +80,7 @@ Public Class frmEventAdd
                         "EchoBeliever.PostalCode, EchoBeliever.Address1, EchoBeliever.Address2, EchoBeliever.Telephone, EchoBeliever.SeiriNo, EchoBeliever.Kubun1, " & _
                         "EchoBeliever.Kubun2, EchoBeliever.MasterID, EchoBeliever.SectionCD, EchoBeliever.SectionName, EchoBeliever.Kingaku, EchoBeliever.Assortment, " & _
                         "EchoBeliever.AcreCD, EchoBeliever.AcreName, EchoBeliever.AcreLine, EchoBeliever.AcreNo, EchoBeliever.SeshuKana, EchoBeliever.PostFG " & _
-                        "FROM EchoBeliever WHERE (((EchoBeliever.ID)=" & strGyoujiID & "));"
+                        "FROM EchoBeliever WHERE (((EchoBeliever.ID)=" & strBelieverID & "));"
                         '回向者を登録
                         If CommandDataSet.RegisterSearchCreate(InsInsertText, InsSelText, "EchoBeliever", "") Then
                             Return True
@@ -94,32 +94,32 @@ Public Class frmEventAdd
                     ' takes BelieverCnt as its BelieverID and so points at the new believer row.
                     Try
                         'すでに過去履歴がある場合、履歴を引き継く 2006/09/17
-                        Dim olecmdTokusou As New OleDb.OleDbDataAdapter( _
-                        "SELECT * FROM EchoList WHERE (((GyoujiID)=" & lblCopyGyoujiID.Text & ") AND ((BelieverID)=" & strGyoujiID & ")) ORDER BY ID", EOleDbconnection)
-                        Dim dtstTokusou As New DataSet
-                        olecmdTokusou.Fill(dtstTokusou, "EchoList")
+                        Dim olecmdEchoList As New OleDb.OleDbDataAdapter( _
+                        "SELECT * FROM EchoList WHERE (((GyoujiID)=" & lblCopyGyoujiID.Text & ") AND ((BelieverID)=" & strBelieverID & ")) ORDER BY ID", EOleDbconnection)
+                        Dim dtstEchoList As New DataSet
+                        olecmdEchoList.Fill(dtstEchoList, "EchoList")
 
-                        If dtstTokusou.Tables("EchoList").DefaultView.Count <> 0 Then
-                            For p As Integer = 0 To dtstTokusou.Tables("EchoList").DefaultView.Count - 1
-                                TokusouListCnt = ""
+                        If dtstEchoList.Tables("EchoList").DefaultView.Count <> 0 Then
+                            For p As Integer = 0 To dtstEchoList.Tables("EchoList").DefaultView.Count - 1
+                                EchoListCnt = ""
                                 Try
                                     ' The ID is read again before every entry insert, because each
                                     ' insert changes the maximum.
-                                    TokusouListCnt = FormInitMaxID("SELECT Max(ID) AS TotalCount FROM EchoList;", "EchoList", "")
+                                    EchoListCnt = FormInitMaxID("SELECT Max(ID) AS TotalCount FROM EchoList;", "EchoList", "")
                                     InsSelText = "SELECT * FROM EchoList"
                                     'A写し新
                                     InsInsertText = "INSERT INTO EchoList (ID, GyoujiID, JisshiDate1, JisshiDate2, HouseNo, Setainushi, SetainushiKana, Seshu, Touba1, " & _
                                     "Touba2, Touba3, Touba4, EchoKB, Kaimyou, KaimyouKana, Hyoujijun, Bikou, PostalCode, Address1, Address2, Telephone, SeiriNo, Kubun1, Kubun2, " & _
                                     "GenzaiID, Number1, Number2, Number3, Kubun3, Kubun4, Kubun5, Bikou2, Bikou3, Ninzuu, ToubaKB, Kingaku, BelieverID, DeathDate, Zokugara, " & _
                                     "DeathAge, BelieverName, BelieverNameKana, Sex, JapanYear, Seireki, Tuki, Hi, SeshuKana, OldID) " & _
-                                    "SELECT " & TokusouListCnt & ", " & mCnt & ", EchoList.JisshiDate1, EchoList.JisshiDate2, EchoList.HouseNo, EchoList.Setainushi, " & _
+                                    "SELECT " & EchoListCnt & ", " & mCnt & ", EchoList.JisshiDate1, EchoList.JisshiDate2, EchoList.HouseNo, EchoList.Setainushi, " & _
                                     "EchoList.SetainushiKana, EchoList.Seshu, EchoList.Touba1, EchoList.Touba2, EchoList.Touba3, EchoList.Touba4, EchoList.EchoKB, " & _
                                     "EchoList.Kaimyou, EchoList.KaimyouKana, EchoList.Hyoujijun, EchoList.Bikou, EchoList.PostalCode, EchoList.Address1, EchoList.Address2, " & _
                                     "EchoList.Telephone, EchoList.SeiriNo, EchoList.Kubun1, EchoList.Kubun2, EchoList.GenzaiID, EchoList.Number1, EchoList.Number2, " & _
                                     "EchoList.Number3, EchoList.Kubun3, EchoList.Kubun4, EchoList.Kubun5, EchoList.Bikou2, EchoList.Bikou3, EchoList.Ninzuu, " & _
                                     "EchoList.ToubaKB, EchoList.Kingaku, " & BelieverCnt & ", EchoList.DeathDate, EchoList.Zokugara, EchoList.DeathAge, EchoList.BelieverName," & _
                                     " EchoList.BelieverNameKana, EchoList.Sex, EchoList.JapanYear, EchoList.Seireki, EchoList.Tuki, EchoList.Hi, EchoList.SeshuKana, EchoList.OldID " & _
-                                    "FROM EchoList WHERE (((EchoList.ID)=" & dtstTokusou.Tables("EchoList").DefaultView.Item(p)("ID").ToString & "));"
+                                    "FROM EchoList WHERE (((EchoList.ID)=" & dtstEchoList.Tables("EchoList").DefaultView.Item(p)("ID").ToString & "));"
                                     '特殊を登録
                                     If CommandDataSet.RegisterSearchCreate(InsInsertText, InsSelText, "EchoList", "") Then
                                         Return True
