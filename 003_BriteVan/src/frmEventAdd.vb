@@ -3,14 +3,14 @@ Public Class frmEventAdd
     Private Sub txtEchoName_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtEchoName.KeyPress
         ' Enter moves focus to the next field. Handled stops the Enter character from reaching the
         ' text box.
-        If e.KeyChar = Microsoft.VisualBasic.ChrW(13) Then
+        If e.KeyChar = vbCr Then
             e.Handled = True
             txtDisplayOrderNo.Focus()
         End If
     End Sub
 
     Private Sub txtDisplayOrderNo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtDisplayOrderNo.KeyPress
-        If e.KeyChar = Microsoft.VisualBasic.ChrW(13) Then
+        If e.KeyChar = vbCr Then
             e.Handled = True
             btnRegister.Focus()
         End If
