@@ -83,8 +83,8 @@ Public Class frmCreateEventFromPastBook
 
         Dim lngRegCnt, lngMaxDispNo, lngBelieverID, lngListDispNo As Long
         Dim ds, dsBeliever As DataSet
-        Dim lstrSelectText, lstrTableName As String
-        Dim strNewEventNo, strNewPastBookNo, strNewEchoListNo As String
+        Dim lstrSelectText, lstrInsertText As String
+        Dim strNewEventNo, strNewBelieverNo, strNewEchoListNo As String
         Dim blnErrorFLG As Boolean
 
         blnErrorFLG = False
@@ -104,7 +104,7 @@ Public Class frmCreateEventFromPastBook
         ' from them.
         strNewEventNo = Me.FormInitMaxID _
             ("SELECT Max(ID) AS TotalCount FROM MasterGyouji;", "MasterGyouji", "")
-        strNewPastBookNo = Me.FormInitMaxID _
+        strNewBelieverNo = Me.FormInitMaxID _
             ("SELECT Max(ID) AS TotalCount FROM EchoBeliever;", "EchoBeliever", "")
         strNewEchoListNo = Me.FormInitMaxID _
             ("SELECT Max(ID) AS TotalCount FROM EchoList;", "EchoList", "")
@@ -142,13 +142,13 @@ Public Class frmCreateEventFromPastBook
                 lngBelieverID = 0
                 dv2 = New DataView(dsBeliever.Tables("Believer"), "HouseNo=" & dr.Row("HouseNo").ToString, "", DataViewRowState.CurrentRows)
                 If dv2.Count <> 0 Then
-                    ' Believer IDs continue from the base in strNewPastBookNo, one per household
+                    ' Believer IDs continue from the base in strNewBelieverNo, one per household
                     ' that has believer rows. With a base of 100, the third such household gets
                     ' 102. A household with no believer rows keeps ID 0.
-                    lngBelieverID = Long.Parse(strNewPastBookNo) + lngMaxDispNo
+                    lngBelieverID = Long.Parse(strNewBelieverNo) + lngMaxDispNo
                     ' True means the insert failed and its message was shown: the copy stops.
                     If clsCreateEvent.Create_A_Directive_Believer_Data _
-                        (dv2, strNewEventNo, strNewPastBookNo, lngBelieverID, lngMaxDispNo) Then Return True
+                        (dv2, strNewEventNo, strNewBelieverNo, lngBelieverID, lngMaxDispNo) Then Return True
                     lngMaxDispNo = lngMaxDispNo + 1
                 End If
 
@@ -185,14 +185,14 @@ Public Class frmCreateEventFromPastBook
             ' The event master row is written only after the whole copy has run. An empty display
             ' order falls back to the new event ID. Any other text has been checked to parse as an
             ' integer before the copy.
-            lstrTableName = "INSERT INTO MasterGyouji(ID, EchoName, ToubaName1, ToubaName2, ToubaName3, ToubaName4" & _
+            lstrInsertText = "INSERT INTO MasterGyouji(ID, EchoName, ToubaName1, ToubaName2, ToubaName3, ToubaName4" & _
                                 ", Bikou, Koumoku1, Koumoku2, DisplayOrderNo)" & _
                             " VALUES (" & strNewEventNo & _
                                    ", '" & txtEchoName.Text.Replace("'", "''") & "', '', '', '', '', '', '', '', " & _
                                      If(txtDisplayOrderNo.Text = "", strNewEventNo, _
                                         Long.Parse(txtDisplayOrderNo.Text, Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture).ToString(Globalization.CultureInfo.InvariantCulture)) & ");"
             If CommandDataSet.RegisterSearchCreate _
-                (lstrTableName, lstrSelectText, "MasterGyouji", "") = True Then
+                (lstrInsertText, lstrSelectText, "MasterGyouji", "") = True Then
 
             Else
                 Exit Try
@@ -202,7 +202,7 @@ Public Class frmCreateEventFromPastBook
             blnErrorFLG = True
         Finally
             lstrSelectText = ""
-            lstrTableName = ""
+            lstrInsertText = ""
         End Try
 
         RegisterEchoList = blnErrorFLG
