@@ -71,9 +71,9 @@ Public Class clsCreateEvent
     ByVal EchoBelieverID As Long, ByVal i_Plus As Long) As Boolean
 
         Try
-            Dim strWhere As String
+            Dim strSelectText As String
             ' This is the table to reload after the insert, not a filter.
-            strWhere = "SELECT * FROM EchoBeliever"
+            strSelectText = "SELECT * FROM EchoBeliever"
 
             Dim strInsertFields As String
             strInsertFields = "INSERT INTO EchoBeliever(" & _
@@ -107,7 +107,7 @@ Public Class clsCreateEvent
             ", '" & SqlText(Trim(dView.Item(0)("Yagou").ToString)) & "', ''" & _
             ", 0);"
             ' The result of the register call is passed back: True when the insert failed.
-            If CommandDataSet.RegisterSearchCreate(strInsert, strWhere, "EchoBeliever", "") = True Then
+            If CommandDataSet.RegisterSearchCreate(strInsert, strSelectText, "EchoBeliever", "") = True Then
                 '登録失敗
                 Return True
             Else
@@ -127,8 +127,8 @@ Public Class clsCreateEvent
     ByVal MaxEchoListID As String, ByVal EchoBelieverID As Long, ByVal i_Plus As Long) As Boolean
         ' i_Plusは１からEchoListに複数のデータを追加するための値
         Try
-            Dim strWhere As String
-            strWhere = "SELECT * FROM EchoList"
+            Dim strSelectText As String
+            strSelectText = "SELECT * FROM EchoList"
 
             Dim strInsert As String
 
@@ -219,7 +219,7 @@ Public Class clsCreateEvent
                       "', " & drView.Row("ID").ToString & _
                       ");"
             End If
-            If CommandDataSet.RegisterSearchCreate(strInsert, strWhere, "EchoList", "") = True Then
+            If CommandDataSet.RegisterSearchCreate(strInsert, strSelectText, "EchoList", "") = True Then
                 '登録失敗
                 Return True
             Else
