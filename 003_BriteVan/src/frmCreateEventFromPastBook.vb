@@ -217,7 +217,6 @@ Public Class frmCreateEventFromPastBook
     End Sub
 
     Private Sub btnRegister_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRegister.Click
-        Dim CommDB As CommandDataSet
         Dim rpcnt As String
 
 
@@ -232,7 +231,7 @@ Public Class frmCreateEventFromPastBook
         rpcnt = ""
         ' The match is on the exact name text. Quotes are doubled so an apostrophe stays inside
         ' the SQL literal. Any non-empty result means the name is taken.
-        rpcnt = CommDB.FormInitSelectData _
+        rpcnt = CommandDataSet.FormInitSelectData _
             ("SELECT ID FROM MasterGyouji WHERE EchoName='" & txtEchoName.Text.Replace("'", "''") & "';", "MasterGyouji", "ID", "").ToString
         If rpcnt <> "" Then
 
