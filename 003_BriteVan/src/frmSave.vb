@@ -79,10 +79,10 @@ Public Class frmSave
                 Dim BackupFileName As String
                 Dim returnvalue As Long
                 Dim retFullPath As String
-                Dim foldername As String
+                Dim archiveFileName As String
                 Dim cmdLine As String
                 Dim outputText As String
-                foldername = sfd.FileName
+                archiveFileName = sfd.FileName
                 Me.Refresh()
                 Me.Cursor = Cursors.WaitCursor
 
@@ -126,13 +126,13 @@ Public Class frmSave
                 BackupFileName = MainPath & "\*.mdb"
                 retFullPath = System.Environment.GetFolderPath( _
                 System.Environment.SpecialFolder.MyDocuments)
-                cmdLine = "a " & AddQuotesToFN(foldername) & " " & AddQuotesToFN(BackupFileName) & ""
+                cmdLine = "a " & AddQuotesToFN(archiveFileName) & " " & AddQuotesToFN(BackupFileName) & ""
                 ' Both Unlha calls add to the same archive, so the .ini files join the .mdb files
                 ' already stored there; "a" is the LHA add command. No output buffer is given, so
                 ' its size is 0.
                 returnvalue = Unlha(0, cmdLine, outputText, 0)
                 BackupFileName = MainPath & "\*.ini"
-                cmdLine = "a " & AddQuotesToFN(foldername) & " " & AddQuotesToFN(BackupFileName) & ""
+                cmdLine = "a " & AddQuotesToFN(archiveFileName) & " " & AddQuotesToFN(BackupFileName) & ""
                 ' The .ini step runs only when the .mdb step succeeded, so a failure of either
                 ' reaches the check below.
                 If returnvalue = 0 Then returnvalue = Unlha(0, cmdLine, outputText, 0)
