@@ -78,7 +78,6 @@ Public Class frmSave
                 System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
                 Dim BackupFileName As String
                 Dim returnvalue As Long
-                Dim retFullPath As String
                 Dim archiveFileName As String
                 Dim cmdLine As String
                 Dim outputText As String
@@ -124,8 +123,6 @@ Public Class frmSave
                 End If
                 '書庫へ書き込む
                 BackupFileName = MainPath & "\*.mdb"
-                retFullPath = System.Environment.GetFolderPath( _
-                System.Environment.SpecialFolder.MyDocuments)
                 cmdLine = "a " & AddQuotesToFN(archiveFileName) & " " & AddQuotesToFN(BackupFileName) & ""
                 ' Both Unlha calls add to the same archive, so the .ini files join the .mdb files
                 ' already stored there; "a" is the LHA add command. No output buffer is given, so
@@ -136,8 +133,6 @@ Public Class frmSave
                 ' The .ini step runs only when the .mdb step succeeded, so a failure of either
                 ' reaches the check below.
                 If returnvalue = 0 Then returnvalue = Unlha(0, cmdLine, outputText, 0)
-                Dim baseFileName As String
-                baseFileName = sfd.FileName
                 Me.Cursor = Cursors.Default
                 If returnvalue = 0 Then
                     MessageBox.Show("終了しました。", _
