@@ -70,8 +70,8 @@ Public Class frmFukugen
    
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim ret As Long
-        Dim srcfilelist As String
-        Dim bkno As String
+        Dim srcFileName As String
+        Dim outputText As String
         Try
 
             OpenFileDialog1.Filter = "沙羅回向バックアップファイル (*.lzh)|*.lzh"
@@ -90,12 +90,12 @@ Public Class frmFukugen
                 Exit Sub
             End If
 
-            srcfilelist = OpenFileDialog1.FileName
+            srcFileName = OpenFileDialog1.FileName
 
 
             ' Extraction reads this copy, not the chosen file. An earlier backup.lzh is
             ' overwritten.
-            System.IO.File.Copy(srcfilelist, MainPath & "\backup.lzh", True)
+            System.IO.File.Copy(srcFileName, MainPath & "\backup.lzh", True)
 
             Dim arcArg As String
             Dim destDir As String
@@ -127,7 +127,7 @@ Public Class frmFukugen
 
 
             ' No output buffer is given, so its size is 0.
-            ret = Unlha(0, arcArg, bkno, 0)
+            ret = Unlha(0, arcArg, outputText, 0)
 
             Me.Cursor = Cursors.Default
 
