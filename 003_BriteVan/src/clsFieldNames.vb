@@ -6,12 +6,12 @@ Public Class clsFieldNames
     ''' <summary>
     ''' Declared String, so IDs compare as text, not numbers.
     ''' </summary>
-    Private intFieldID As String
+    Private strFieldID As String
 
     Sub New(ByVal FName As String, _
             ByVal FID As String)
         strFieldName = FName
-        intFieldID = FID
+        strFieldID = FID
     End Sub
 
     ReadOnly Property FName() As String
@@ -22,7 +22,7 @@ Public Class clsFieldNames
 
     ReadOnly Property FID() As String
         Get
-            Return intFieldID
+            Return strFieldID
         End Get
     End Property
 End Class

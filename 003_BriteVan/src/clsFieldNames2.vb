@@ -6,12 +6,12 @@ Public Class clsFieldNames2
     ''' <summary>
     ''' Declared String, so IDs compare as text, not numbers.
     ''' </summary>
-    Private intFieldID2 As String
+    Private strFieldID2 As String
 
     Sub New(ByVal FName2 As String, _
             ByVal FID2 As String)
         strFieldName2 = FName2
-        intFieldID2 = FID2
+        strFieldID2 = FID2
     End Sub
 
     ReadOnly Property FName2() As String
@@ -22,7 +22,7 @@ Public Class clsFieldNames2
 
     ReadOnly Property FID2() As String
         Get
-            Return intFieldID2
+            Return strFieldID2
         End Get
     End Property
 End Class

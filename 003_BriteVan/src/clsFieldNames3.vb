@@ -6,12 +6,12 @@ Public Class clsFieldNames3
     ''' <summary>
     ''' Declared String, so IDs compare as text, not numbers.
     ''' </summary>
-    Private intFieldID3 As String
+    Private strFieldID3 As String
 
     Sub New(ByVal FName3 As String, _
             ByVal FID3 As String)
         strFieldName3 = FName3
-        intFieldID3 = FID3
+        strFieldID3 = FID3
     End Sub
 
     ReadOnly Property FName3() As String
@@ -22,7 +22,7 @@ Public Class clsFieldNames3
 
     ReadOnly Property FID3() As String
         Get
-            Return intFieldID3
+            Return strFieldID3
         End Get
     End Property
 End Class
