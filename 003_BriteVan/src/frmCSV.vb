@@ -20,7 +20,7 @@ Public Class frmCSV
         End If
         ' The hidden label picks the export mode. Only "1" fills the list and builds the query;
         ' "2" and "3" leave both empty.
-        Select Case Me.lblFormID.Text.ToString
+        Select Case Me.lblFormID.Text
             Case "1"
                 Call EchoBelieverInit()
             Case "2"
@@ -102,7 +102,7 @@ Public Class frmCSV
 
 
     Private Sub btnWriteCSV_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnWriteCSV.Click
-        Select Case Me.lblFormID.Text.ToString
+        Select Case Me.lblFormID.Text
             Case "1" '回向方行事
                 Call EchoBelieverWriteCSV()
             Case "2"

@@ -43,11 +43,11 @@ Public Class frmMasterUser
 
     Private Sub RegisterInitialValues()
         Try
-            Dim initFileName As Object = MainPath & "\BriteVan.ini"
+            Dim initFileName As String = MainPath & "\BriteVan.ini"
             ' Only the two entries go to the Startup section; the client name is stored
             ' separately.
-            WritePrivateProfileString("Startup", "Moji1", Me.txtMoji1.Text.ToString, initFileName.ToString)
-            WritePrivateProfileString("Startup", "Moji2", Me.txtMoji2.Text.ToString, initFileName.ToString)
+            WritePrivateProfileString("Startup", "Moji1", Me.txtMoji1.Text, initFileName)
+            WritePrivateProfileString("Startup", "Moji2", Me.txtMoji2.Text, initFileName)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "INIファイル書出し", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try

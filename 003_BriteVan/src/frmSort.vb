@@ -139,12 +139,12 @@ Public Class frmSort
     ''' Writes the current SortSelectText, so it must run after the click handler has built it.
     ''' </summary>
     Private Sub RegisterInitialValues()
-        Dim strFileName As Object
+        Dim strFileName As String
 
         Try
             strFileName = MainPath & "\BriteVan.ini"
             'Echo帳票(一覧)の場合*******************************************************************
-            WritePrivateProfileString("Startup", "SortSaveEcho", SortSelectText, strFileName.ToString)
+            WritePrivateProfileString("Startup", "SortSaveEcho", SortSelectText, strFileName)
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "INIファイル書出し", MessageBoxButtons.OK, MessageBoxIcon.Warning)
